@@ -240,6 +240,12 @@ Module allgemein
         Dim count As Integer
         Dim drl As DataRow
 
+        ' The SQL users of the settings are read for the orphaned-user repair, and the table
+        ' sizes of an earlier run are dropped.
+        Dim cls As Class_sql_copy = New Class_sql_copy
+        cls.dt_user_create()
+        dt_database_tables.Clear()
+
         ' Each entry is copied on its own; a failure exits copy_01 for that row only, and the loop
         ' goes on with the next one.
         For count = 0 To dt_copy.Rows.Count - 1
@@ -1059,7 +1065,7 @@ ENDE:
                     Dim dv_tabellen As DataView
                     dv_tabellen = New DataView
                     dv_tabellen.Table = dt_database_tables
-                    dv_tabellen.RowFilter = "Server = '" & drl.Item("server") & "' AND Datenbank = '" & drl.Item("database") & "'"
+                    dv_tabellen.RowFilter = "Server = '" & Split(drl.Item("Destination_name"), "\")(0) & "' AND Datenbank = '" & drl.Item("Destination_database") & "'"
                     dv_tabellen.Sort = "size DESC"
                     If dv_tabellen.Count > 0 Then
                         mail_body = mail_body & "<br>"

@@ -115,13 +115,15 @@ Public Class Class_sql_copy
     End Sub
     ''' <summary>
     ''' Button1 toggles: while Timer_Run is enabled a click cancels, otherwise it starts a run.
+    ''' Without settings (v_db_name empty) or after an access error there is nothing to run, so it
+    ''' takes the cancel path, which ends the program through Timer_Abbruch.
     ''' </summary>
     Public Sub start()
         Dim x As Integer
         f.Timer_Abbruch.Enabled = False
         '## Tooltip-Control
         Dim toolTip1 As New ToolTip()
-        If f.Timer_Run.Enabled Then
+        If f.Timer_Run.Enabled Or v_db_name = "" Or v_db_zugriff_fehler Then
             'Abbrechen
             status_show(f, "", False)
             f.Timer_Run.Enabled = False

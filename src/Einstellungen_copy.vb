@@ -179,6 +179,7 @@ Public Class Einstellungen_copy
                     If f.Button1.Enabled = False Then
                         Dim toolTip1 As New ToolTip()
                         vstart_time_akt = 0
+                        v_db_zugriff_fehler = False
                         f.Button1.Enabled = True
                         f.Button1.Text = "SQL Copy"
                         f.Button1.Image = My.Resources.Resources.ResourceManager.GetObject("data_copy")

@@ -119,7 +119,7 @@ Module h_db
         End Try
         Return r
     End Function
-    Public Function nz(ByVal dt As DataTable, ByVal xrow As Integer, ByVal xcolumn As String, ByVal xnullvalue) As Object
+    Public Function nz(ByVal dt As DataTable, ByVal xrow As Integer, ByVal xcolumn As String, ByVal xnullvalue As Object) As Object
         'Nullwertbehandlung nicht über function, weil feldname als string übergeben wird
         'xnullvalue = Wert, der eingetragen werden soll, wenn in der DB ein DBNull vorliegt
         nz = xnullvalue
