@@ -659,7 +659,7 @@ Module allgemein
             ' The source-side copy is only removed after a successful copy. The destination-side
             ' copy is removed after the restore further down.
             If file_copy_delete_after_backup Then
-                class_h_file.delete(cls.cFile_source, True, "", True)
+                class_h_file.delete(cFile_source, True, "", True)
             End If
             File_copy_dauer = DateTime.Now.Subtract(File_copy_start)
             dt_copy.Rows(xrow).Item("file_copy_dauer") = CInt(File_copy_dauer.TotalSeconds)
@@ -705,7 +705,7 @@ Module allgemein
 
         If cls.cFile_copy Then
             If file_copy_delete_after_backup Then
-                class_h_file.delete(cls.cFile_destination, True, "", True)
+                class_h_file.delete(Replace(cls.cFile_destination, "#DB#", Source_Database), True, "", True)
             End If
         End If
 

@@ -17,7 +17,7 @@ CREATE TABLE einstellungen (
 INSERT INTO einstellungen VALUES (2, 0, NULL, 25, 0, NULL, NULL, NULL, NULL, NULL, 1200, 0);
 
 CREATE TABLE copy (
-  ID INTEGER PRIMARY KEY,
+  ID INTEGER PRIMARY KEY AUTOINCREMENT,
   active BIT,
   source_Server TEXT,
   source_Instance TEXT,
@@ -44,7 +44,7 @@ CREATE TABLE copy (
 );
 
 CREATE TABLE SQL_User (
-  ID INTEGER PRIMARY KEY,
+  ID INTEGER PRIMARY KEY AUTOINCREMENT,
   active BIT,
   Server TEXT,
   Instance TEXT,
