@@ -1,5 +1,5 @@
 -- Settings database of sql_copy (<exe name>.mdb beside the exe). Every column matches a control
--- of the same name in its settings window.
+-- of the same name in its settings window. Names compare without case, as in Access.
 CREATE TABLE einstellungen (
   version INTEGER,
   send_mail BIT,
@@ -46,8 +46,8 @@ CREATE TABLE copy (
 CREATE TABLE SQL_User (
   ID INTEGER PRIMARY KEY AUTOINCREMENT,
   active BIT,
-  Server TEXT,
-  Instance TEXT,
-  SQL_User TEXT,
+  Server TEXT COLLATE NOCASE,
+  Instance TEXT COLLATE NOCASE,
+  SQL_User TEXT COLLATE NOCASE,
   SQL_pwd TEXT
 );
