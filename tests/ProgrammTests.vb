@@ -4,11 +4,15 @@ Imports netDumbster.smtp
 Public Class ProgrammTests
 
     <Fact>
-    Public Sub Without_settings_file_the_window_names_it_and_the_program_ends_by_itself()
+    Public Sub Without_settings_file_or_active_entry_in_batch_mode_the_program_ends_by_itself()
         Dim o As String = Ordner()
         Dim p As Process = Programm_starten(o, Path.Combine(o, "evl"))
         Assert.True(p.WaitForExit(60000))
         Assert.Contains(Eventlog_eintraege(Path.Combine(o, "evl")), Function(e) e.Contains("Die Datei '" & o & "/sql_copy.mdb' wurde nicht gefunden."))
+
+        Mdb_sql(Einstellungen_mdb(o), "UPDATE einstellungen SET Batchmodus = 1")
+        p = Programm_starten(o, Path.Combine(o, "evl"))
+        Assert.True(p.WaitForExit(60000))
     End Sub
 
     Private Function Batch_lauf(ByVal xfehler As Boolean) As SmtpMessage
