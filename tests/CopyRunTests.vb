@@ -55,6 +55,8 @@ Public Class CopyRunTests
         Copy_eintrag(mdb, 6, "quelle", "verkauf", "ziel", "verkauf_kopie", o)
         Mdb_sql(mdb, "UPDATE copy SET source_Database = 'e_restore', file_copy = 0, destination_Restore_Filename = '" & Path.Combine(o, "fehlt.bak") & "' WHERE ID = 6")
         Sql("quelle", "master", "CREATE DATABASE [e_restore]")
+        Copy_eintrag(mdb, 7, "quelle", "f_ziel_fehlt", "ziel", "fehlt", o)
+        Sql("quelle", "master", "CREATE DATABASE [f_ziel_fehlt]")
 
         UI(Sub()
                Dim dt As DataTable = Lauf(mdb)
@@ -63,24 +65,12 @@ Public Class CopyRunTests
                Assert.Contains("Login failed for user 'app'", Zeile(dt, "c_login")("message"))
                Assert.StartsWith("Backup fehlgeschlagen: Cannot open backup device", Zeile(dt, "d_backup")("message"))
                Assert.StartsWith("Restore fehlgeschlagen: Cannot open backup device", Zeile(dt, "e_restore")("message"))
-               For Each db As String In {"a_server_fehlt", "b_gibt_es_nicht", "c_login", "d_backup", "e_restore"}
+               Assert.StartsWith("Ermitteln der Datenbankdateien (Ziel): The database 'fehlt' does not exist", Zeile(dt, "f_ziel_fehlt")("message"))
+               For Each db As String In {"a_server_fehlt", "b_gibt_es_nicht", "c_login", "d_backup", "e_restore", "f_ziel_fehlt"}
                    Assert.True(Zeile(dt, db)("error"))
                Next
                Assert.False(Zeile(dt, "verkauf")("error"))
-               Assert.Equal(Zeile(dt, "e_restore")("message"), allgemein.f.Status_fehler.Text)
-           End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub A_missing_destination_database_fails_when_its_files_are_listed()
-        Dim o As String = Ordner()
-        Dim mdb As String = Einstellungen_mdb(o)
-        Server_mit_Daten(o, mdb)
-        Mdb_sql(mdb, "UPDATE copy SET destination_Database = 'fehlt' WHERE ID = 1")
-        UI(Sub()
-               Dim z As DataRow = Zeile(Lauf(mdb), "verkauf")
-               Assert.True(z("error"))
-               Assert.StartsWith("Ermitteln der Datenbankdateien (Ziel): The database 'fehlt' does not exist", z("message"))
+               Assert.Equal(Zeile(dt, "f_ziel_fehlt")("message"), allgemein.f.Status_fehler.Text)
            End Sub)
     End Sub
 
