@@ -159,13 +159,18 @@ Namespace Global.System.Data.OleDb
             Return 0
         End Function
 
+        ''' <summary>Data file and log file of a sysdatabases row together.</summary>
+        Private Shared Function Groesse_db(ByVal cn As OleDbConnection, ByVal z As DataRow) As Long
+            Return Groesse(Datei(cn.ServerFolder, z("data_file"))) + Groesse(Datei(cn.ServerFolder, z("log_file")))
+        End Function
+
         Private Shared Function sp_databases(ByVal cn As OleDbConnection, ByVal m As SqliteConnection) As DataTable
             Dim dt As New DataTable
             dt.Columns.Add("DATABASE_NAME", GetType(String))
             dt.Columns.Add("DATABASE_SIZE", GetType(Integer))
             dt.Columns.Add("REMARKS", GetType(String))
             For Each z As DataRow In Lesen(m, "SELECT * FROM sysdatabases ORDER BY name").Rows
-                dt.Rows.Add(z("name"), CInt((Groesse(Datei(cn.ServerFolder, z("data_file"))) + Groesse(Datei(cn.ServerFolder, z("log_file")))) \ 1024), DBNull.Value)
+                dt.Rows.Add(z("name"), CInt(Groesse_db(cn, z) \ 1024), DBNull.Value)
             Next
             Return dt
         End Function
@@ -183,8 +188,7 @@ Namespace Global.System.Data.OleDb
                 If dbs.Rows.Count = 0 Then Throw New OleDbException("The database '" & xname & "' does not exist. Supply a valid database name. To see available databases, use sys.databases.")
             End If
             For Each z As DataRow In dbs.Rows
-                Dim bytes As Long = Groesse(Datei(cn.ServerFolder, z("data_file"))) + Groesse(Datei(cn.ServerFolder, z("log_file")))
-                dt.Rows.Add(z("name"), Format(bytes / 1048576, "0.00") & " MB", "sa", z("rowid"), "", "Recovery=" & z("recovery_model"), "130")
+                dt.Rows.Add(z("name"), Format(Groesse_db(cn, z) / 1048576, "0.00") & " MB", "sa", z("rowid"), "", "Recovery=" & z("recovery_model"), "130")
             Next
             Dim ergebnis As List(Of DataTable) = Liste(dt)
             If xname <> "" Then
