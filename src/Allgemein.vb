@@ -312,6 +312,16 @@ Module allgemein
 
         Source_Database = cls.cSource_Database
         Destination_Database = cls.cDestination_Database
+        If cls.cSource_Instance = "" Then
+            dt_copy.Rows(xrow).Item("Source_name") = cls.cSource_Server
+        Else
+            dt_copy.Rows(xrow).Item("Source_name") = cls.cSource_Server & "\" & cls.cSource_Instance
+        End If
+        If cls.cDestination_Instance = "" Then
+            dt_copy.Rows(xrow).Item("Destination_name") = cls.cDestination_Server
+        Else
+            dt_copy.Rows(xrow).Item("Destination_name") = cls.cDestination_Server & "\" & cls.cDestination_Instance
+        End If
 
         err_description = "Copy (" & xrow + 1 & "/" & anz & ")" & "  " & Source_Database & " -> " & Destination_Database & vbCrLf
         cls.status_show(f, err_description & "Prüfen ...", False)
@@ -363,16 +373,6 @@ Module allgemein
 
         dt_copy.Rows(xrow).Item("Gestartet") = Format(DateTime.Now, "dd.MM.yyyy HH:mm")
 
-        If Source_instance = "" Then
-            dt_copy.Rows(xrow).Item("Source_name") = Source_server
-        Else
-            dt_copy.Rows(xrow).Item("Source_name") = Source_server & "\" & Source_instance
-        End If
-        If destination_instance = "" Then
-            dt_copy.Rows(xrow).Item("Destination_name") = destination_server
-        Else
-            dt_copy.Rows(xrow).Item("Destination_name") = destination_server & "\" & destination_instance
-        End If
         dt_copy.AcceptChanges()
 
         Dim source1 As String = Source_server & " / " & Source_Database

@@ -95,13 +95,12 @@ Module h
             mail_pwd = ""
             SMTP_SSL = False
 
-            ' xto_ keeps the whole list while xto is cut down to single addresses.
-            xto_ = xto
-
             'Empfängeradresse
             'mit ; gtennt können mehrere Empänger angegeben werden
             my_mail_pos = 0
             If xto = "" Then xto = class_h_db.nz(dt, 0, "SMTP_to", "")
+            ' xto_ keeps the whole list while xto is cut down to single addresses.
+            xto_ = xto
 
             If xto <> "" Then
                 'Wenn nur ein Empänger:

@@ -19,12 +19,16 @@ Public Class ProgrammTests
         Dim o As String = Ordner()
         Dim mdb As String = Einstellungen_mdb(o)
         Server_mit_Daten(o, mdb)
-        If xfehler Then Copy_eintrag(mdb, 2, "fehlt", "lager", "ziel", "verkauf_kopie", o)
+        If xfehler Then
+            Copy_eintrag(mdb, 2, "fehlt", "lager", "ziel", "verkauf_kopie", o)
+            Copy_eintrag(mdb, 3, "quelle", "archiv", "ziel", "archiv_kopie", o)
+            Mdb_sql(mdb, "UPDATE copy SET destination_Restore_Filename = NULL WHERE ID = 3")
+        End If
         Using smtp As SimpleSmtpServer = SimpleSmtpServer.Start(Configuration.Configure().WithRandomPort().Port)
-            Mdb_sql(mdb, "UPDATE einstellungen SET Batchmodus = 1, send_mail = 1, SMTP_Server = '127.0.0.1', SMTP_Server_Port = " & smtp.Configuration.Port & ", SMTP_from = 'sqlcopy@test.local', SMTP_to = 'admin@test.local'")
+            Mdb_sql(mdb, "UPDATE einstellungen SET Batchmodus = 1, send_mail = 1, SMTP_Server = '127.0.0.1', SMTP_Server_Port = " & smtp.Configuration.Port & ", SMTP_from = 'sqlcopy@test.local', SMTP_to = 'admin@test.local" & If(xfehler, "; chef@test.local", "") & "'")
             Dim p As Process = Programm_starten(o, Path.Combine(o, "evl"))
             Assert.True(p.WaitForExit(120000))
-            Assert.Equal(If(xfehler, 2, 1), Eventlog_eintraege(Path.Combine(o, "evl")).Length)
+            Assert.Equal(If(xfehler, 3, 1), Eventlog_eintraege(Path.Combine(o, "evl")).Length)
             Assert.Equal(2L, Sql("ziel", "verkauf_kopie", "SELECT count(*) FROM kunden"))
             Assert.Equal(1, smtp.ReceivedEmailCount)
             Return smtp.ReceivedEmail(0)
@@ -55,7 +59,10 @@ Public Class ProgrammTests
         Dim mail As SmtpMessage = Batch_lauf(True)
         Dim body As String = Text(mail)
         Assert.Equal("SQL Copy: FEHLER", mail.Subject)
+        Assert.Equal({"admin@test.local", "chef@test.local"}, mail.ToAddresses.Select(Function(a) a.Address))
         Assert.Contains("Fehler: Verbindung zu SQL-Server (Quelle) fehlgeschlagen", body)
+        Assert.Contains("archiv -> archiv_kopie", body)
+        Assert.Contains("Fehler: Beim Kopieren auf einen anderen Server muss der Dateiname (Restore) definiert werden (Eintrag 2).", body)
         Assert.Contains("kunden ", body)
     End Sub
 
