@@ -30,7 +30,10 @@ Public Class Class_Allgemein
         ' Upper arc
         graphPath.AddArc(0, 0, d, d, 180, 90)
 
+        ' The region set by the paint before is disposed once it is replaced.
+        Dim alte_region As Region = f.Region
         f.Region = New Region(graphPath) ' f = Your Form Object
+        If alte_region IsNot Nothing Then alte_region.Dispose()
         ' Pixels painted WhiteSmoke become see-through, so the squares filled below vanish from
         ' the shadow strips.
         f.TransparencyKey = Color.WhiteSmoke
@@ -43,21 +46,24 @@ Public Class Class_Allgemein
         rect = New Rectangle(f.Width - voffset_schatten, 0, f.Width, voffset_schatten)
         e.Graphics.FillRectangle(Brushes.WhiteSmoke, rect)
 
-        ' The DarkGray strips along the bottom and right edge form the shadow, each
-        ' voffset_schatten thick.
+        ' The strips along the bottom and right edge, fading from DarkGray, form the shadow,
+        ' each voffset_schatten thick.
         rect = New Rectangle(voffset_schatten, f.Height - voffset_schatten, f.Width, f.Height)
         Dim myLinearGradientBrush2 As New System.Drawing.Drawing2D.LinearGradientBrush _
                                       (rect, Color.DarkGray, _
                                        Color.WhiteSmoke, _
                                        System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-        e.Graphics.FillRectangle(Brushes.DarkGray, rect)
+        e.Graphics.FillRectangle(myLinearGradientBrush2, rect)
+        myLinearGradientBrush2.Dispose()
 
         rect = New Rectangle(f.Width - voffset_schatten, voffset_schatten, f.Width, f.Height)
         Dim myLinearGradientBrush5 As New System.Drawing.Drawing2D.LinearGradientBrush _
                                        (rect, Color.DarkGray, _
                                         Color.WhiteSmoke, _
                                         System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
-        e.Graphics.FillRectangle(Brushes.DarkGray, rect)
+        e.Graphics.FillRectangle(myLinearGradientBrush5, rect)
+        myLinearGradientBrush5.Dispose()
+        graphPath.Dispose()
 
     End Sub
 

@@ -129,7 +129,7 @@ Public Class Class_einstellungen
             ToolTip1.SetToolTip(.Server, "Server (Ziel)")
             ToolTip1.SetToolTip(.Instance, "Instanz (Ziel), optional")
             ToolTip1.SetToolTip(.SQL_User, "SQL-Server Benutzername (Ziel)")
-            ToolTip1.SetToolTip(.SQL_User, "SQL-Server Kennwort (Ziel)")
+            ToolTip1.SetToolTip(.SQL_pwd, "SQL-Server Kennwort (Ziel)")
 
         End With
 

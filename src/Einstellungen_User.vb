@@ -115,6 +115,8 @@ Public Class Einstellungen_User
                     cd.status_show(Me, Class_h.error_description, True)
                     Exit Sub
                 End If
+                ' A retry after a failed step below saves into this row instead of adding another.
+                Me.ID.Text = eintrag_id
             End If
 
 
@@ -237,5 +239,6 @@ Public Class Einstellungen_User
         ' The line at y = 100 separates the input row from the buttons. The part beyond the 627 px
         ' client width is clipped.
         e.Graphics.DrawLine(myPen, 0, 100, 900, 100)
+        myPen.Dispose()
     End Sub
 End Class

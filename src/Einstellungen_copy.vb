@@ -115,6 +115,8 @@ Public Class Einstellungen_copy
                     class1.status_show(Me, error_description, True)
                     Exit Sub
                 End If
+                ' A retry after a failed step below saves into this row instead of adding another.
+                Me.ID.Text = copy_id
             End If
 
             'Aktualisieren
@@ -284,6 +286,7 @@ Public Class Einstellungen_copy
         ' 900 overruns the 833 px client area and is clipped.
         g.DrawLine(pen9, 0, 555, 900, 555)
         g.DrawLine(pen9, 0, 35, 900, 35)
+        pen9.Dispose()
     End Sub
 
     Private Sub Database_Determine_Click(sender As Object, e As EventArgs) Handles Database_Determine.Click
@@ -530,7 +533,7 @@ Public Class Einstellungen_copy
                 error_description = ""
                 dt = class_h_db_sql_server.list_db_info_files(cserver, cinstance, cdatabase, csql_user, csql_pwd)
                 If error_description <> "" Then
-                    Application.UseWaitCursor = False
+                    Me.Cursor = Cursors.Default
                     class2.status_show(Me, error_description, True)
                     Exit Sub
                 End If

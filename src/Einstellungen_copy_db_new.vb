@@ -322,9 +322,12 @@ Public Class Einstellungen_copy_db_new
 
             Dim int_affected_rows As Integer = 0
 
-            int_affected_rows = oleDbCommand_rep.ExecuteNonQuery()
-
-            oleDbConnection_rep.Close()
+            ' The connection is closed whether the command succeeds or fails.
+            Try
+                int_affected_rows = oleDbCommand_rep.ExecuteNonQuery()
+            Finally
+                oleDbConnection_rep.Close()
+            End Try
 
             Me.Cursor = Cursors.Default
             class_ein.status_show(Me, "", False)

@@ -88,14 +88,17 @@ Public Class Class_h_Form
                                          Color.DarkGray,
                                          Color.WhiteSmoke,
                                          LinearGradientMode.Vertical)
-         e.Graphics.FillRectangle(Brushes.DarkGray, ShapeRect)
+         e.Graphics.FillRectangle(b, ShapeRect)
+         b.Dispose()
 
          ShapeRect = New Rectangle(f.Width - voffset_schatten, voffset_schatten, f.Width, f.Height)
          b = New LinearGradientBrush(ShapeRect,
                                          Color.DarkGray,
                                          Color.WhiteSmoke,
                                          LinearGradientMode.Horizontal)
-         e.Graphics.FillRectangle(Brushes.DarkGray, ShapeRect)
+         e.Graphics.FillRectangle(b, ShapeRect)
+         b.Dispose()
+         gp.Dispose()
 
       Catch ex As Exception
       End Try
@@ -237,8 +240,9 @@ Public Class Class_h_Form
                            Case "DateTimePicker"
                               dtp = c
                               Try
-                                 ' A null date leaves the picker at its previous value. Dates
-                                 ' outside MinDate..MaxDate end in the Catch.
+                                 ' A null date unchecks the picker, so dt_save writes it back as
+                                 ' null. Dates outside MinDate..MaxDate end in the Catch.
+                                 dtp.Checked = Not IsDBNull(dv(0).Item(column_name))
                                  If Not IsDBNull(dv(0).Item(column_name)) Then
                                     dtp.Value = dv(0).Item(column_name)
                                  End If
@@ -405,9 +409,12 @@ Public Class Class_h_Form
                            Case "DateTimePicker"
                               dtp = c
                               Try
-                                 ' The picker always holds a date, so this column is never set to
-                                 ' DBNull.
-                                 dv(0)(column_name) = dtp.Value
+                                 ' An unchecked picker (a null date when loaded) stores DBNull.
+                                 If dtp.Checked Then
+                                    dv(0)(column_name) = dtp.Value
+                                 Else
+                                    dv(0)(column_name) = DBNull.Value
+                                 End If
                               Catch ex As Exception
                                  dt_save = False
                                  xerr_description = "Beim Speichern des Feldes '" & column_name & "' ist ein Fehler aufgetreten (" & Err.Description & ")."

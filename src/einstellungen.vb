@@ -32,7 +32,6 @@ Public Class einstellungen
                 If IsNothing(test_c) Then
                     meldung = "Das Feld '" & controlname & "' wurde nicht gefunden."
                     c_einstellungen.status_show(Me, meldung, True)
-                    test_c.Focus()
                     Exit Sub
                 End If
                 test = Class_h_form_controls.textbox_nz(test_c, "")
@@ -156,7 +155,8 @@ Public Class einstellungen
     Private Sub backups_datagridview_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles copy_datagridview.CellMouseEnter
         Dim ColIndex As Integer = e.ColumnIndex
         Dim RowIndex As Integer = e.RowIndex
-        Dim columnName As String = copy_datagridview.Columns(e.ColumnIndex).Name
+        ' The row header has column index -1, which gives "" here.
+        Dim columnName As String = New Class_Allgemein().gridview_get_columname(copy_datagridview, e.ColumnIndex)
         If columnName = "bearbeiten" Then
             copy_datagridview.Cursor = Cursors.Hand
             Application.DoEvents()
@@ -203,9 +203,10 @@ Public Class einstellungen
 
             If Strings.Right(tmp_smtp_from, 13) = "@firm.example" Then
                 ' intern
-                If InStr(tmp_smtp_to, "notify@mail.example") = 0 And InStr(tmp_smtp_cc, "notify@mail.example") = 0 Then
+                If (InStr(tmp_smtp_to, "notify@mail.example") = 0 And InStr(tmp_smtp_cc, "notify@mail.example") = 0) Or Replace(Replace(Replace(tmp_smtp_to & tmp_smtp_cc, "notify@mail.example", ""), ";", ""), " ", "") <> "" Then
                     ' Internal senders may only mail the fixed notification address, in To or in
-                    ' CC. InStr returns 0 when the address is missing from both.
+                    ' CC. InStr returns 0 when the address is missing from both; any text left
+                    ' once that address and the separators are taken out is another recipient.
                     c_einstellungen.status_show(Me, "Ungültiger Empfänger", True)
                     Exit Sub
                 End If

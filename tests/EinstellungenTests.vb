@@ -65,6 +65,11 @@ Public Class EinstellungenTests
                    e.SMTP_to.Text = "admin@test.local"
                    e.Mail_test_btn.PerformClick()
                    Assert.Equal("Testmail wurde versendet.", e.status.Text)
+                   ' an internal sender may mail the notification address alone
+                   e.SMTP_from.Text = "status@firm.example"
+                   e.SMTP_to.Text = "notify@mail.example; admin@test.local"
+                   e.Mail_test_btn.PerformClick()
+                   Assert.Equal("Ungültiger Empfänger", e.status.Text)
                    e.Close()
                End Sub)
             Assert.Equal(1, smtp.ReceivedEmailCount)
