@@ -46,10 +46,9 @@ Public Class class_h_db
             Dim xConnectionState As Int32 = allgemein.v_db.State
             ' Close is only called when the connection is not already closed.
             If xConnectionState <> ConnectionState.Closed Then allgemein.v_db.Close()
+            db_close = True
         Catch ex As Exception
             db_close = False
-        Finally
-            db_close = True
         End Try
     End Function
 
@@ -70,6 +69,7 @@ Public Class class_h_db
         Catch ex As Exception
             Class_h.error_description = Err.Description
             Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "get_double()", xsql, Err.Description)
+            db_close()
         End Try
         Return xret
     End Function
@@ -90,6 +90,7 @@ Public Class class_h_db
         Catch ex As Exception
             Class_h.error_description = Err.Description
             Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "get_boolean()", xsql, Err.Description)
+            db_close()
         End Try
         Return xret
     End Function
@@ -109,6 +110,7 @@ Public Class class_h_db
         Catch ex As Exception
             Class_h.error_description = Err.Description
             Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "get_date()", xsql, Err.Description)
+            db_close()
         End Try
         Return xret
     End Function
@@ -130,6 +132,7 @@ Public Class class_h_db
         Catch ex As Exception
             Class_h.error_description = Err.Description
             Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "get_sring()", xsql, Err.Description)
+            db_close()
         End Try
         Return xret
     End Function
@@ -374,8 +377,8 @@ Public Class class_h_db
                 xformat = "0.00000"
         End Select
         ' Format follows the current culture. With a comma as the decimal sign, 1234.5 at 2 places
-        ' gives "1234,50" and then "1234.50".
-        xret = Replace(Replace(Format(xzahl, xformat), ".", ""), ",", ".")
+        ' gives "1234,50" and then "1234.50"; with a dot it stays "1234.50".
+        xret = Replace(Format(xzahl, xformat), ",", ".")
         Return xret
     End Function
 
@@ -394,7 +397,7 @@ Public Class class_h_db
 
     Public Shared Function sql_datum_von_bis(ByVal xvon As DateTime, ByVal xbis As DateTime) As String
         Dim xret As String = " BETWEEN '" & Format(xvon, "dd") & "-" & Format(xvon, "MM") & "-" & Format(xvon, "yyyy") & " " & "00:00:00" & "'"
-        xret = xret & " AND '" & Format(xbis, "dd") & "-" & Format(xbis, "MM") & "-" & Format(xbis, "yyyy") & "' "
+        xret = xret & " AND '" & Format(xbis, "dd") & "-" & Format(xbis, "MM") & "-" & Format(xbis, "yyyy") & " " & "23:59:59" & "' "
         Return xret
     End Function
 

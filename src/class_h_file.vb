@@ -93,9 +93,9 @@ Public Class class_h_file
 
         Try
             ' For a file path the parent is returned, for example "C:\data\a.txt" gives
-            ' "C:\data\".
+            ' "C:\data\". A bare file name has no parent and gives "".
             verzeichnis = Path.GetDirectoryName(xdatei)
-            If Right(verzeichnis, 1) <> "\" Then
+            If verzeichnis <> "" And Right(verzeichnis, 1) <> "\" Then
                 verzeichnis = verzeichnis & "\"
             End If
             directory_get = verzeichnis

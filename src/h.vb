@@ -164,10 +164,11 @@ Module h
 
             '.world4you.com -> Sonderbehanldung
             If Right(xfrom, 13) = "@corp.example" Then
-                ' xto and xcc hold only the last address split off above, not the full lists.
-                ' Senders in this domain use the fixed settings below instead of the table and
-                ' need that recipient; otherwise the error is reported and GoTo skips Return True.
-                If InStr(xto, "empfaenger@mail.example") = 0 And InStr(xcc, "empfaenger@mail.example") = 0 Then
+                ' xto and xcc hold only the last address split off above, so the recipients added
+                ' to the mail are searched. Senders in this domain use the fixed settings below
+                ' instead of the table and need that recipient; otherwise the error is reported
+                ' and GoTo skips Return True.
+                If InStr(MailMessage_.To.ToString(), "empfaenger@mail.example") = 0 And InStr(MailMessage_.CC.ToString(), "empfaenger@mail.example") = 0 Then
                     sql_copy.status_fehler_show(allgemein.f, "Fehler beim Versenden des Mails: Ungültiger Empfänger", True)
                     write_eventlog("Fehler beim Versenden des Mails: Ungültiger Empfänger", True)
                     GoTo end_function
@@ -230,6 +231,9 @@ Module h
             ' Inside this Catch, Err.Description carries the message of the caught exception.
             sql_copy.status_fehler_show(allgemein.f, "Fehler beim Versenden des Mails: " & Err.Description, True)
             write_eventlog("Fehler beim Versenden des Mails: " & Err.Description, True)
+        Finally
+            If MailMessage_ IsNot Nothing Then MailMessage_.Dispose()
+            If SmtpClient_ IsNot Nothing Then SmtpClient_.Dispose()
         End Try
 ' Reached only through the GoTo; no value was assigned, so the function returns False.
 end_function:
@@ -321,8 +325,8 @@ end_function:
                 a = "0.000"
         End Select
         ' Format uses the current culture; with a comma decimal separator 1234.5 at 2 places gives
-        ' "1234,50", which becomes "1234.50".
-        h_sql_zahl = Replace(Replace(Format(xzahl, a), ".", ""), ",", ".")
+        ' "1234,50", which becomes "1234.50"; with a dot it stays "1234.50".
+        h_sql_zahl = Replace(Format(xzahl, a), ",", ".")
     End Function
     ''' <summary>
     ''' Returns the trimmed value of the first line starting with xeintrag, or "" when file or key
@@ -355,9 +359,11 @@ end_function:
                 ' For xeintrag "Server", the line "Server = db01" gives "db01".
                 If Left(s, 1) = "=" Then s = Mid(s, 2)
                 s = Trim(s)
+                ts.Close()
                 h_ini_einlesen = s : Exit Function
             End If
         Loop
+        ts.Close()
         h_ini_einlesen = ""
     End Function
 
@@ -410,8 +416,9 @@ end_function:
             ddate = ddate & Format(DatePart(DateInterval.Second, xdate), "00")
         End If
         ddate = ddate & ".000000"
-        ' The offset is always +060 minutes, whatever the local time zone.
-        ddate = ddate & "+060"
+        ' The offset is the local time zone's UTC offset in minutes on that date, e.g. +060 in
+        ' winter and +120 in summer in Central Europe.
+        ddate = ddate & Format(TimeZoneInfo.Local.GetUtcOffset(xdate).TotalMinutes, "+000;-000")
         date_to_wmidate = ddate
     End Function
     Public Function wmidate_to_date(ByVal xwmidate As String) As Date

@@ -39,14 +39,15 @@ Module h_db
 
         v_db.ConnectionString = v
         Try
+            ' h_db_open reports a failed open only through error_description and the state.
             h_db_open()
+            db_connect = (v_db.State = ConnectionState.Open)
         Catch ex As Exception
             Class_h.error_description = Err().Description
             db_connect = False
             Exit Function
             'verbindung aufheben, wenn geöffnet
         Finally
-            db_connect = True
             ' The connection is only opened as a test and closed again.
             h_db_close()
         End Try
