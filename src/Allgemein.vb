@@ -527,6 +527,7 @@ Module allgemein
             cls.status_fehler_show(f, Error_message, True)
             dt_copy.AcceptChanges()
             Destination_cnn.Close()
+            Source_cnn.Close()
             Exit Sub
         End Try
         Try
@@ -549,6 +550,7 @@ Module allgemein
             cls.status_fehler_show(f, Error_message, True)
             dt_copy.AcceptChanges()
             Destination_cnn.Close()
+            Source_cnn.Close()
             Exit Sub
         End If
 
@@ -559,6 +561,7 @@ Module allgemein
             cls.status_fehler_show(f, Error_message, True)
             dt_copy.AcceptChanges()
             Destination_cnn.Close()
+            Source_cnn.Close()
             Exit Sub
         End If
 
@@ -575,6 +578,7 @@ Module allgemein
             cls.status_fehler_show(f, Error_message, True)
             dt_copy.AcceptChanges()
             Destination_cnn.Close()
+            Source_cnn.Close()
             Exit Sub
         End If
 
@@ -595,7 +599,7 @@ Module allgemein
 
             ' sp_helpdb returns one row per database with the name in column 0 and the size text
             ' in column 1. A failure here is ignored, so "size" stays empty and the mail just
-            ' omits it.
+            ' omits it. The reader is closed so that the backup can run on the same connection.
             Dim reader As OleDbDataReader = cmd.ExecuteReader()
             While reader.Read()
                 If reader(0).ToString() = Source_Database Then
@@ -603,6 +607,7 @@ Module allgemein
                     dt_copy.AcceptChanges()
                 End If
             End While
+            reader.Close()
         Catch ex As Exception
 
         End Try
@@ -626,6 +631,7 @@ Module allgemein
             dt_copy.Rows(xrow).Item("message") = Error_message
             dt_copy.AcceptChanges()
             Source_cnn.Close()
+            Destination_cnn.Close()
             Exit Sub
         End Try
 
@@ -654,6 +660,7 @@ Module allgemein
                 dt_copy.Rows(xrow).Item("message") = Error_message
                 dt_copy.AcceptChanges()
                 Source_cnn.Close()
+                Destination_cnn.Close()
                 Exit Sub
             End If
             ' The source-side copy is only removed after a successful copy. The destination-side
@@ -697,6 +704,7 @@ Module allgemein
             dt_copy.Rows(xrow).Item("message") = Error_message
             dt_copy.AcceptChanges()
             Source_cnn.Close()
+            Destination_cnn.Close()
             Exit Sub
         End Try
         Restore_dauer = DateTime.Now.Subtract(Restore_dauer_start)
@@ -726,6 +734,7 @@ Module allgemein
                     cls.status_fehler_show(f, Error_message, True)
                     dt_copy.AcceptChanges()
                     Destination_cnn.Close()
+                    Source_cnn.Close()
                     Exit Sub
                 End If
             Else
@@ -736,11 +745,11 @@ Module allgemein
                     For xx = 0 To dt_file.Rows.Count - 1
                         ' The user is looked up by destination server, instance and user name.
                         ' Without an instance, entries for any instance of that server match.
-                        Dim filt As String = "server='" & destination_server & "' "
+                        Dim filt As String = "server='" & Replace(destination_server, "'", "''") & "' "
                         If destination_instance <> "" Then
-                            filt = filt & " AND instance='" & destination_instance & "' "
+                            filt = filt & " AND instance='" & Replace(destination_instance, "'", "''") & "' "
                         End If
-                        filt = filt & " AND SQL_User='" & dt_file.Rows(xx).Item("Username") & "' "
+                        filt = filt & " AND SQL_User='" & Replace(dt_file.Rows(xx).Item("Username"), "'", "''") & "' "
                         Dim dv_user As DataView = New DataView
                         Try
                             dv_user.Table = dt_user
@@ -785,6 +794,7 @@ Module allgemein
                                     cls.status_fehler_show(f, Error_message, True)
                                     dt_copy.AcceptChanges()
                                     Destination_cnn.Close()
+                                    Source_cnn.Close()
                                     Exit Sub
                                 End If
                             Else
@@ -939,6 +949,7 @@ ENDE:
                     mail_body = mail_body & "<h1>" & Computername
                     If IsDBNull(drl.Item("Source_version")) = False Then
                         version = drl.Item("Source_version")
+                        productname = ""
                         If IsDBNull(drl.Item("Source_productname")) = False Then
                             productname = drl.Item("Source_productname")
                         End If
@@ -992,7 +1003,7 @@ ENDE:
                     'Version 13.0.5026.0x0 (SQL Server 2016)
                 End If
                 If IsDBNull(drl.Item("Destination_instance")) = False Then
-                    mail_body = mail_body & "\" & drl.Item("Destination_server")
+                    mail_body = mail_body & "\" & drl.Item("Destination_instance")
                 End If
                 mail_body = mail_body & "</span><br>"
 

@@ -310,9 +310,10 @@ Public Class Class_h_db_sql_server
                 ' keep DBNull in the four added columns.
                 If xtable.Rows(i)("TABLE_TYPE") = "TABLE" AndAlso xtable.Rows(i)("TABLE_OWNER") <> "sys" Then
                     ' Each qualifying table costs a separate call, and with it a separate
-                    ' connection. If table_size returns Nothing, the next lines throw and the
-                    ' whole result becomes Nothing.
-                    xtable_temp = table_size(xserver, xinstance, xdb, xtable.Rows(i)("TABLE_NAME"), xuser, xpwd)
+                    ' connection. The name goes with its schema, e.g. [lager].[artikel], so tables
+                    ' outside the login's default schema are found. If table_size returns Nothing,
+                    ' the next lines throw and the whole result becomes Nothing.
+                    xtable_temp = table_size(xserver, xinstance, xdb, "[" & Replace(xtable.Rows(i)("TABLE_OWNER"), "]", "]]") & "].[" & Replace(xtable.Rows(i)("TABLE_NAME"), "]", "]]") & "]", xuser, xpwd)
                     ' DataColumnCollection lookups ignore case, so "server" reaches the column
                     ' added as "Server".
                     xtable.Rows(i)("server") = xserver
@@ -359,7 +360,7 @@ Public Class Class_h_db_sql_server
             Dim dv As DataView
             dv = New DataView
             dv.Table = xtable
-            dv.RowFilter = "[Database Name] ='" & xdb & "'"
+            dv.RowFilter = "[Database Name] ='" & Replace(xdb, "'", "''") & "'"
 
             If dv.Count = 1 Then
                 ' Column index 1 is the log size in MB. The result stays -1 unless exactly one row

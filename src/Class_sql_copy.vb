@@ -54,6 +54,9 @@ Public Class Class_sql_copy
     Public cCheck_destination_Restore_Filename As Boolean = True
     Public cCheck_File_copy As Boolean = False
 
+    '## Tooltip-Control: one for the start/cancel button, however often it is clicked
+    Friend Shared toolTip1 As New ToolTip()
+
     ''' <summary>
     ''' Starts the form's hide timer for the status line. The interval is in milliseconds, so
     ''' xsekunden = 5 gives 5000. Any error, including overflow for very large values, is swallowed.
@@ -121,8 +124,6 @@ Public Class Class_sql_copy
     Public Sub start()
         Dim x As Integer
         f.Timer_Abbruch.Enabled = False
-        '## Tooltip-Control
-        Dim toolTip1 As New ToolTip()
         If f.Timer_Run.Enabled Or v_db_name = "" Or v_db_zugriff_fehler Then
             'Abbrechen
             status_show(f, "", False)
@@ -218,6 +219,8 @@ Public Class Class_sql_copy
             ergebnis = cSource_Instance
             If ergebnis <> "" Then
                 cGet_Instance = ergebnis
+            Else
+                cGet_Instance = ""
             End If
 
             status_name = "source_Database"
@@ -302,6 +305,8 @@ check_Source_Database:
                     ergebnis = cDestination_Instance
                     If ergebnis <> "" Then
                         cGet_Instance = ergebnis
+                    Else
+                        cGet_Instance = ""
                     End If
 
                     cGet_WindowsAuthentication = cDestination_WindowsAuthentication

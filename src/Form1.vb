@@ -36,7 +36,7 @@ Public Class Form1
             cls.status_fehler_show(Me, Err.Description, True)
         End Try
 
-        Dim toolTip1 As New ToolTip()
+        Dim toolTip1 As ToolTip = Class_sql_copy.toolTip1
         vstart_time_akt = 0
         Button1.Text = "SQL Copy"
         Button1.Image = My.Resources.data_copy

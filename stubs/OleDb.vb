@@ -49,6 +49,8 @@ Namespace Global.System.Data.OleDb
         ' SQLOLEDB only: the server's folder and the connected database.
         Friend ServerFolder As String
         Friend DatabaseName As String
+        ' The reader of the last ExecuteReader: as in OleDb, no other command runs while it is open.
+        Friend Reader As OleDbDataReader
 
         Public ReadOnly Property State As ConnectionState
             Get
@@ -98,6 +100,7 @@ Namespace Global.System.Data.OleDb
             If Sqlite IsNot Nothing Then Sqlite.Dispose()
             Sqlite = Nothing
             ServerFolder = Nothing
+            Reader = Nothing
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -137,6 +140,9 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>The result sets; Nothing where SQLite runs the statement itself.</summary>
         Private Function Server_Ergebnis(ByRef xanzahl As Integer) As List(Of DataTable)
+            If Connection IsNot Nothing AndAlso Connection.Reader IsNot Nothing AndAlso Not Connection.Reader.IsClosed Then
+                Throw New InvalidOperationException("There is already an open DataReader associated with this Connection which must be closed first.")
+            End If
             If Connection IsNot Nothing AndAlso Connection.ServerFolder IsNot Nothing Then Return SqlServerStub.Execute(Me, xanzahl)
             Return Nothing
         End Function
@@ -173,7 +179,8 @@ Namespace Global.System.Data.OleDb
                 End Using
                 tabellen = New List(Of DataTable) From {dt}
             End If
-            Return New OleDbDataReader(tabellen)
+            Connection.Reader = New OleDbDataReader(tabellen)
+            Return Connection.Reader
         End Function
     End Class
 

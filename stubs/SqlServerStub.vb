@@ -4,7 +4,8 @@
 '   A server NAME or NAME\INSTANCE is a folder there (names ignore case).
 '   The server's own file data\master.mdf (SQLite) keeps its databases (sysdatabases) and logins
 '   (syslogins: name, sid, password). A database is an SQLite file at its data-file path, with a
-'   log file beside it, and keeps its users in sysusers (name, sid).
+'   log file beside it, and keeps its users in sysusers (name, sid). A table "schema.name" lies in
+'   that schema, any other in dbo.
 ' It answers the statements sql_copy sends (sp_databases, sp_helpdb, sp_tables, sp_spaceused,
 ' sp_change_users_login, @@VERSION, DBCC SQLPERF(LOGSPACE), sys.databases, BACKUP, RESTORE,
 ' CREATE DATABASE) from its files; any other statement runs on the connected database's file.
@@ -212,6 +213,10 @@ Namespace Global.System.Data.OleDb
             For Each z As DataRow In Lesen(cn.Sqlite, "SELECT name, type FROM sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE 'sqlite%' ORDER BY name").Rows
                 If String.Equals(z("name"), "sysusers", StringComparison.OrdinalIgnoreCase) Then
                     dt.Rows.Add(cn.DatabaseName, "sys", z("name"), "SYSTEM TABLE", DBNull.Value)
+                ElseIf z("name").ToString().Contains(".") Then
+                    ' a table "schema.name" lies in that schema
+                    Dim teile() As String = z("name").ToString().Split("."c)
+                    dt.Rows.Add(cn.DatabaseName, teile(0), teile(1), UCase(z("type")), DBNull.Value)
                 Else
                     dt.Rows.Add(cn.DatabaseName, "dbo", z("name"), UCase(z("type")), DBNull.Value)
                 End If
@@ -219,7 +224,14 @@ Namespace Global.System.Data.OleDb
             Return dt
         End Function
 
-        Private Shared Function sp_spaceused(ByVal cn As OleDbConnection, ByVal xtabelle As String) As DataTable
+        Private Shared Function sp_spaceused(ByVal cn As OleDbConnection, ByVal xobjname As String) As DataTable
+            ' @objname is [schema].[name], schema.name or name (schema dbo)
+            Dim teile As New List(Of String)
+            For Each treffer As Match In Regex.Matches(xobjname, Name_Muster & "|[^.\[\]]+")
+                teile.Add(If(treffer.Groups(1).Success, treffer.Groups(1).Value.Replace("]]", "]"), treffer.Value))
+            Next
+            Dim xtabelle As String = teile(teile.Count - 1)
+            If teile.Count > 1 AndAlso Not String.Equals(teile(teile.Count - 2), "dbo", StringComparison.OrdinalIgnoreCase) Then xtabelle = teile(teile.Count - 2) & "." & xtabelle
             Dim anzahl As Object = Lesen(cn.Sqlite, "SELECT count(*) FROM [" & xtabelle.Replace("]", "]]") & "]").Rows(0)(0)
             Dim daten As Long = Seiten(cn, "name = ?", xtabelle)
             Dim index As Long = Seiten(cn, "name IN (SELECT name FROM sqlite_master WHERE type = 'index' AND tbl_name = ?)", xtabelle)
@@ -227,7 +239,7 @@ Namespace Global.System.Data.OleDb
             For Each spalte As String In {"name", "rows", "reserved", "data", "index_size", "unused"}
                 dt.Columns.Add(spalte, GetType(String))
             Next
-            dt.Rows.Add(xtabelle, anzahl.ToString(), KB(daten + index), KB(daten), KB(index), "0 KB")
+            dt.Rows.Add(teile(teile.Count - 1), anzahl.ToString(), KB(daten + index), KB(daten), KB(index), "0 KB")
             Return dt
         End Function
 

@@ -16,11 +16,13 @@ Public Class DatenbankTests
     <Fact>
     Public Sub Picker_lists_the_servers_databases_and_fills_source_and_destination()
         Dim o As String = Ordner()
-        Server_anlegen(o, "quelle", "ziel")
-        Sql("quelle", "master", "CREATE DATABASE [lager]")
+        Server_anlegen(o, "quelle/inst", "ziel")
+        Sql("quelle\inst", "master", "CREATE DATABASE [lager]")
         Sql("ziel", "master", "CREATE DATABASE [archiv]")
         UI(Sub()
+               ' source on a named instance, destination on the default instance of another server
                Dim k As Einstellungen_copy = Eintrag_oeffnen(o)
+               k.source_Instance.Text = "inst"
                k.Database_Determine.PerformClick()
                Dim p As Einstellungen_copy_db = allgemein.f_einstellungen_copy_db
                Assert.Equal({"lager", "master"}, CType(p.Database_cbo.DataSource, DataTable).AsEnumerable().Select(Function(z) CStr(z("Database_name"))).ToArray())
@@ -29,6 +31,7 @@ Public Class DatenbankTests
                Assert.Equal("lager", k.source_Database.Text)
 
                k.Destination_Database_determine.PerformClick()
+               Assert.Equal("Datenbank wählen (Ziel)", allgemein.f_einstellungen_copy_db.Text)
                allgemein.f_einstellungen_copy_db.Database_cbo.SelectedValue = "archiv"
                allgemein.f_einstellungen_copy_db.Button1.PerformClick()
                Assert.Equal("archiv", k.destination_database.Text)

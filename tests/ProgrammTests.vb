@@ -10,6 +10,12 @@ Public Class ProgrammTests
         Assert.True(p.WaitForExit(60000))
         Assert.Contains(Eventlog_eintraege(Path.Combine(o, "evl")), Function(e) e.Contains("Die Datei '" & o & "/sql_copy.mdb' wurde nicht gefunden."))
 
+        ' a settings file that cannot be opened
+        File.WriteAllText(Path.Combine(o, "sql_copy.mdb"), New String("x"c, 2048))
+        p = Programm_starten(o, Path.Combine(o, "evl"))
+        Assert.True(p.WaitForExit(60000))
+        File.Delete(Path.Combine(o, "sql_copy.mdb"))
+
         Mdb_sql(Einstellungen_mdb(o), "UPDATE einstellungen SET Batchmodus = 1")
         p = Programm_starten(o, Path.Combine(o, "evl"))
         Assert.True(p.WaitForExit(60000))
@@ -50,6 +56,7 @@ Public Class ProgrammTests
         Assert.Contains("Dauer Backup: ", body)
         Assert.Contains("Tabellen:", body)
         Assert.Contains("kunden ", body)
+        Assert.Contains("artikel ", body)
         Assert.Contains("SQL User 'app' wiederhergestellt.", body)
         Assert.Contains("SQL User 'gast': nicht in den Einstellungen definiert", body)
     End Sub

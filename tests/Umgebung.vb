@@ -84,7 +84,7 @@ Module Umgebung
     End Function
 
     ''' <summary>
-    ''' Source server "quelle" with database verkauf (table kunden, users app and gast), destination
+    ''' Source server "quelle" with database verkauf (tables kunden and lager.artikel, users app and gast), destination
     ''' server "ziel" with verkauf_kopie; SQL_User knows app on ziel.
     ''' </summary>
     Sub Server_mit_Daten(ByVal xordner As String, ByVal xmdb As String)
@@ -92,7 +92,7 @@ Module Umgebung
         Directory.CreateDirectory(Path.Combine(xordner, "sicherung"))
         Directory.CreateDirectory(Path.Combine(xordner, "ziel_sicherung"))
         Sql("quelle", "master", "CREATE DATABASE [verkauf]")
-        Sql("quelle", "verkauf", "CREATE TABLE kunden (id INTEGER PRIMARY KEY, name TEXT); CREATE INDEX ix_name ON kunden (name); INSERT INTO kunden (name) VALUES ('Meier'), ('Huber')")
+        Sql("quelle", "verkauf", "CREATE TABLE kunden (id INTEGER PRIMARY KEY, name TEXT); CREATE INDEX ix_name ON kunden (name); INSERT INTO kunden (name) VALUES ('Meier'), ('Huber'); CREATE TABLE [lager.artikel] (nr INTEGER)")
         Sql("quelle", "master", "INSERT INTO syslogins VALUES ('app', 'sid-app', 'pw'), ('gast', 'sid-gast', 'pw')")
         Sql("quelle", "verkauf", "INSERT INTO sysusers VALUES ('app', 'sid-app'), ('gast', 'sid-gast')")
         Sql("ziel", "master", "CREATE DATABASE [verkauf_kopie]")
