@@ -104,7 +104,7 @@ Public Class Class_einstellungen
         End If
         ' Must run after the radio buttons are set, so the enabled state of the fields matches the
         ' loaded values.
-        einstelllungen_copy_view()
+        einstellungen_copy_view()
         f_einstellungen_copy.Show()
     End Sub
 
@@ -171,7 +171,7 @@ Public Class Class_einstellungen
     ''' fields. Login and password are enabled only for SQL Server authentication. Source and
     ''' destination file paths and the delete option follow the file_copy checkbox.
     ''' </summary>
-    Public Sub einstelllungen_copy_view()
+    Public Sub einstellungen_copy_view()
         Try
             If f_einstellungen_copy.source_Anmeldung_windows_rb.Checked = True Then
                 f_einstellungen_copy.source_SQL_User.Enabled = False

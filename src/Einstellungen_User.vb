@@ -233,7 +233,7 @@ Public Class Einstellungen_User
     End Sub
 
 
-    Private Sub Einstellungen_backup_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+    Private Sub Einstellungen_User_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         Dim myPen As Pen
         myPen = New Pen(Color.DarkGray, 1)
         ' The line at y = 100 separates the input row from the buttons. The part beyond the 627 px

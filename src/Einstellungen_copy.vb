@@ -19,25 +19,25 @@ Public Class Einstellungen_copy
 
     End Sub
 
-    Private Sub Anmeldung_windows_rb_CheckedChanged(sender As Object, e As EventArgs) Handles source_Anmeldung_windows_rb.CheckedChanged
+    Private Sub source_Anmeldung_windows_rb_CheckedChanged(sender As Object, e As EventArgs) Handles source_Anmeldung_windows_rb.CheckedChanged
         Try
             Dim class1 As New Class_einstellungen
             ' CheckedChanged also fires for the radio button being unchecked and when code sets
             ' Checked. Only the focused button, the one the user clicked, refreshes the view, so
             ' it runs once per user change.
             If source_Anmeldung_windows_rb.Focused Then
-                class1.einstelllungen_copy_view()
+                class1.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
         End Try
     End Sub
 
-    Private Sub Anmeldung_user_rb_CheckedChanged(sender As Object, e As EventArgs) Handles source_Anmeldung_user_rb.CheckedChanged
+    Private Sub source_Anmeldung_user_rb_CheckedChanged(sender As Object, e As EventArgs) Handles source_Anmeldung_user_rb.CheckedChanged
         Try
             Dim class1 As New Class_einstellungen
             If source_Anmeldung_user_rb.Focused Then
-                class1.einstelllungen_copy_view()
+                class1.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -275,7 +275,7 @@ Public Class Einstellungen_copy
         End Try
     End Sub
 
-    Private Sub Einstellungen_backup_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+    Private Sub Einstellungen_copy_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         'Paint event of the form
 
         Dim pen9 As New System.Drawing.Pen(System.Drawing.Color.DarkGray, 1)
@@ -419,7 +419,7 @@ Public Class Einstellungen_copy
         Try
             Dim class1 As New Class_einstellungen
             If destination_server_gleich_rb.Focused Then
-                class1.einstelllungen_copy_view()
+                class1.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -445,7 +445,7 @@ Public Class Einstellungen_copy
 
                 End Try
 
-                class1.einstelllungen_copy_view()
+                class1.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -456,7 +456,7 @@ Public Class Einstellungen_copy
         Try
             Dim class1 As New Class_einstellungen
             If Destination_Anmeldung_windows_rb.Focused Then
-                class1.einstelllungen_copy_view()
+                class1.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -467,7 +467,7 @@ Public Class Einstellungen_copy
         Try
             Dim class1 As New Class_einstellungen
             If destination_Anmeldung_user_rb.Focused Then
-                class1.einstelllungen_copy_view()
+                class1.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -727,7 +727,7 @@ Public Class Einstellungen_copy
                         End If
                     End If
                 End If
-                class1.einstelllungen_copy_view()
+                class1.einstellungen_copy_view()
             End If
 
         Catch ex As Exception

@@ -106,7 +106,7 @@ Public Class einstellungen
     ''' timer. The first tick waits for whatever interval was set before it starts; after that the
     ''' interval is 15 ms. From red (255,0,0), G and B need 51 ticks, which is about 0.77 s.
     ''' </summary>
-    Private Sub Timer_status_save_ausblenden_Tick(sender As Object, e As EventArgs) Handles Timer_status_ausblenden.Tick
+    Private Sub Timer_status_ausblenden_Tick(sender As Object, e As EventArgs) Handles Timer_status_ausblenden.Tick
         Try
             Timer_status_ausblenden.Interval = 15
             Dim r As Integer = status.ForeColor.R
@@ -134,7 +134,7 @@ Public Class einstellungen
 
         End Try
     End Sub
-    Private Sub backups_datagridview_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles copy_datagridview.CellContentClick
+    Private Sub copy_datagridview_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles copy_datagridview.CellContentClick
         Try
             ' bearbeiten-Schaltfläche wurde angeklickt!
             Dim c_einstellungen = New Class_einstellungen
@@ -152,7 +152,7 @@ Public Class einstellungen
         Dim c_einstellungen = New Class_einstellungen
         c_einstellungen.copy_bearbeiten(0, 0)
     End Sub
-    Private Sub backups_datagridview_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles copy_datagridview.CellMouseEnter
+    Private Sub copy_datagridview_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles copy_datagridview.CellMouseEnter
         Dim ColIndex As Integer = e.ColumnIndex
         Dim RowIndex As Integer = e.RowIndex
         ' The row header has column index -1, which gives "" here.
