@@ -237,13 +237,13 @@ Public Class Class_einstellungen
     ''' </summary>
     Public Function user_datagridview_view(xid As Long) As Boolean
         user_datagridview_view = False
-        Dim clb As New Class_sql_copy
+        Dim cls As New Class_sql_copy
         Try
             Dim d As New DataTable
             error_description = ""
             d = db_to_dt("select * from SQL_User order by server, Instance, SQL_User", True, "")
             If error_description <> "" Then
-                clb.status_fehler_show(f, "Beim Laden der Einstellungen (SQL User) ist ein Fehler aufgetreten (" & error_description & ").", True)
+                cls.status_fehler_show(f, "Beim Laden der Einstellungen (SQL User) ist ein Fehler aufgetreten (" & error_description & ").", True)
                 Exit Function
             End If
 
@@ -302,16 +302,16 @@ Public Class Class_einstellungen
     End Function
 
     Public Sub einstellungen_öffnen()
-        Dim clb As New Class_sql_copy
+        Dim cls As New Class_sql_copy
         ' Does nothing until a database name is set.
         If v_db_name <> "" Then
             ' Clears both the normal and the error status text before loading.
-            clb.status_show(f, "", True)
-            clb.status_fehler_show(f, "", True)
+            cls.status_show(f, "", True)
+            cls.status_fehler_show(f, "", True)
             error_description = ""
             dt_einstellungen = db_to_dt("select * from einstellungen", True, "")
             If error_description <> "" Then
-                clb.status_fehler_show(f, error_description, True)
+                cls.status_fehler_show(f, error_description, True)
                 Exit Sub
             End If
             ' Stops the main form's Timer_Abbruch. This method does not turn it back on.
@@ -356,13 +356,13 @@ Public Class Class_einstellungen
 
     Public Function copy_datagridview_view(xid As Long) As Boolean
         copy_datagridview_view = False
-        Dim clb As New Class_sql_copy
+        Dim cls As New Class_sql_copy
         Try
             Dim d As New DataTable
             error_description = ""
             d = db_to_dt("select * from copy order by source_server, source_instance, source_database", True, "")
             If error_description <> "" Then
-                clb.status_fehler_show(f, "Beim Laden der Einstellungen (Copy) ist ein Fehler aufgetreten (" & error_description & ").", True)
+                cls.status_fehler_show(f, "Beim Laden der Einstellungen (Copy) ist ein Fehler aufgetreten (" & error_description & ").", True)
                 Exit Function
             End If
 

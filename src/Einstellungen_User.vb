@@ -4,10 +4,10 @@ Public Class Einstellungen_User
         Dim value As String, feldname As String, err_msg As String
         Dim c As Control
 
-        Dim cd As New Class_einstellungen
+        Dim c_einstellungen As New Class_einstellungen
 
         ' Clear any earlier message so a passed check doesn't leave an old error on screen.
-        cd.status_show(Me, "", False)
+        c_einstellungen.status_show(Me, "", False)
         Try
             ' Daten prüfen
             feldname = "Server"
@@ -15,7 +15,7 @@ Public Class Einstellungen_User
 
             If IsNothing(c) Then
                 err_msg = "Das Feld '" & feldname & "' wurde nicht gefunden."
-                cd.status_show(Me, err_msg, True)
+                c_einstellungen.status_show(Me, err_msg, True)
                 Exit Sub
             Else
                 ' An empty box counts as missing, so each of the three fields has to hold text
@@ -23,7 +23,7 @@ Public Class Einstellungen_User
                 value = Class_h_form_controls.textbox_nz(c, "")
                 If value = "" Then
                     err_msg = "Es wurde kein Server eingegeben."
-                    cd.status_show(Me, err_msg, True)
+                    c_einstellungen.status_show(Me, err_msg, True)
                     c.Focus()
                     Exit Sub
                 End If
@@ -34,13 +34,13 @@ Public Class Einstellungen_User
 
             If IsNothing(c) Then
                 err_msg = "Das Feld '" & feldname & "' wurde nicht gefunden."
-                cd.status_show(Me, err_msg, True)
+                c_einstellungen.status_show(Me, err_msg, True)
                 Exit Sub
             Else
                 value = Class_h_form_controls.textbox_nz(c, "")
                 If value = "" Then
                     err_msg = "Es wurde kein SQL Benutzername eingegeben."
-                    cd.status_show(Me, err_msg, True)
+                    c_einstellungen.status_show(Me, err_msg, True)
                     c.Focus()
                     Exit Sub
                 End If
@@ -48,7 +48,7 @@ Public Class Einstellungen_User
                 ' Only the exact text "sa" is rejected here; every other name passes this check.
                 If value = "sa" Then
                     err_msg = "Der SQL Benutzername ist ungültig."
-                    cd.status_show(Me, err_msg, True)
+                    c_einstellungen.status_show(Me, err_msg, True)
                     c.Focus()
                     Exit Sub
                 End If
@@ -59,13 +59,13 @@ Public Class Einstellungen_User
 
             If IsNothing(c) Then
                 err_msg = "Das Feld '" & feldname & "' wurde nicht gefunden."
-                cd.status_show(Me, err_msg, True)
+                c_einstellungen.status_show(Me, err_msg, True)
                 Exit Sub
             Else
                 value = Class_h_form_controls.textbox_nz(c, "")
                 If value = "" Then
                     err_msg = "Es wurde kein Kennwort eingegeben."
-                    cd.status_show(Me, err_msg, True)
+                    c_einstellungen.status_show(Me, err_msg, True)
                     c.Focus()
                     Exit Sub
                 End If
@@ -91,13 +91,13 @@ Public Class Einstellungen_User
 
             If Not Class_h.error_description = "" Then
                 err_msg = "Beim Zugriff auf die Tabelle '" & tb & "' ist ein Fehler aufgetreten (" & Class_h.error_description & ")."
-                cd.status_show(Me, err_msg, True)
+                c_einstellungen.status_show(Me, err_msg, True)
                 Exit Sub
             End If
 
             If dt_check_samedata.Rows.Count > 0 Then
                 err_msg = "Es gibt bereits einen Eintrag mit dem Benutzernamen '" & Server.Text & "'."
-                cd.status_show(Me, err_msg, True)
+                c_einstellungen.status_show(Me, err_msg, True)
                 Server.Focus()
                 Exit Sub
             End If
@@ -112,7 +112,7 @@ Public Class Einstellungen_User
                 Class_h.error_description = ""
                 class_h_db.db_execute(sql_text, False)
                 If Not Class_h.error_description = "" Then
-                    cd.status_show(Me, Class_h.error_description, True)
+                    c_einstellungen.status_show(Me, Class_h.error_description, True)
                     Exit Sub
                 End If
                 ' A retry after a failed step below saves into this row instead of adding another.
@@ -126,7 +126,7 @@ Public Class Einstellungen_User
             dt = class_h_db.db_to_dt("select * from [" & tb & "] where id =" & eintrag_id, False, "")
             If Not Class_h.error_description = "" Then
                 err_msg = "Beim Laden des Eintrags ist ein Fehler aufgetreten (" & Class_h.error_description & ")."
-                cd.status_show(Me, err_msg, True)
+                c_einstellungen.status_show(Me, err_msg, True)
                 Exit Sub
             End If
 
@@ -137,25 +137,25 @@ Public Class Einstellungen_User
             Dim feldnamen_notexists As String = ""
             ' On failure feldnamen_notexists carries the text that is shown to the user.
             If Not Class_h_Form.dt_save(Me, dt, -1, fields, False, "Speichern", feldnamen_notexists) Then
-                cd.status_show(Me, feldnamen_notexists, True)
+                c_einstellungen.status_show(Me, feldnamen_notexists, True)
                 Exit Sub
             End If
 
             ' DataTable im Formular Session in DB speichern
             If Not class_h_db.dt_to_db(dt, tb, "ID") Then
-                cd.status_show(Me, Class_h.error_description, True)
+                c_einstellungen.status_show(Me, Class_h.error_description, True)
                 Exit Sub
             End If
 
-            cd.status_show(Me, "Eintrag wurde gespeichert.", False)
-            cd.status_ausblenden(Me, 1)
-            cd.user_datagridview_view(eintrag_id)
+            c_einstellungen.status_show(Me, "Eintrag wurde gespeichert.", False)
+            c_einstellungen.status_ausblenden(Me, 1)
+            c_einstellungen.user_datagridview_view(eintrag_id)
             Me.Close()
 
 
         Catch ex As Exception
             err_msg = Err.Description
-            cd.status_show(Me, err_msg, True)
+            c_einstellungen.status_show(Me, err_msg, True)
         End Try
     End Sub
 
@@ -198,7 +198,7 @@ Public Class Einstellungen_User
 
     Private Sub delete_btn_Click(sender As Object, e As EventArgs) Handles delete_btn.Click
 
-        Dim ks As Class_einstellungen = New Class_einstellungen()
+        Dim c_einstellungen As Class_einstellungen = New Class_einstellungen()
 
         ' No is the default button, so pressing Enter does not delete.
         If MsgBox("Soll der Eintrag gelöscht werden?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Eintrag löschen") = MsgBoxResult.No Then
@@ -217,18 +217,18 @@ Public Class Einstellungen_User
             Class_h.error_description = ""
             class_h_db.db_execute("delete * from " & tb & " where id = " & eintrag_id, False)
             If Not Class_h.error_description = "" Then
-                ks.status_show(Me, Class_h.error_description, True)
+                c_einstellungen.status_show(Me, Class_h.error_description, True)
                 Exit Sub
             End If
 
 
-            ks.status_show(Me, "Eintrag wurde gelöscht.", False)
-            ks.status_ausblenden(Me, 1)
-            ks.user_datagridview_view(0)
+            c_einstellungen.status_show(Me, "Eintrag wurde gelöscht.", False)
+            c_einstellungen.status_ausblenden(Me, 1)
+            c_einstellungen.user_datagridview_view(0)
             Me.Close()
 
         Catch ex As Exception
-            ks.status_show(Me, Err.Description, True)
+            c_einstellungen.status_show(Me, Err.Description, True)
         End Try
     End Sub
 

@@ -21,12 +21,12 @@ Public Class Einstellungen_copy
 
     Private Sub source_Anmeldung_windows_rb_CheckedChanged(sender As Object, e As EventArgs) Handles source_Anmeldung_windows_rb.CheckedChanged
         Try
-            Dim class1 As New Class_einstellungen
+            Dim c_einstellungen As New Class_einstellungen
             ' CheckedChanged also fires for the radio button being unchecked and when code sets
             ' Checked. Only the focused button, the one the user clicked, refreshes the view, so
             ' it runs once per user change.
             If source_Anmeldung_windows_rb.Focused Then
-                class1.einstellungen_copy_view()
+                c_einstellungen.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -35,9 +35,9 @@ Public Class Einstellungen_copy
 
     Private Sub source_Anmeldung_user_rb_CheckedChanged(sender As Object, e As EventArgs) Handles source_Anmeldung_user_rb.CheckedChanged
         Try
-            Dim class1 As New Class_einstellungen
+            Dim c_einstellungen As New Class_einstellungen
             If source_Anmeldung_user_rb.Focused Then
-                class1.einstellungen_copy_view()
+                c_einstellungen.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -46,43 +46,43 @@ Public Class Einstellungen_copy
 
     Private Sub save_btn_Click(sender As Object, e As EventArgs) Handles save_btn.Click
         Dim myerror As String
-        Dim class1 As New Class_einstellungen
+        Dim c_einstellungen As New Class_einstellungen
 
         Try
-            class1.status_show(Me, "", False)
+            c_einstellungen.status_show(Me, "", False)
 
-            Dim class2 As New Class_sql_copy
-            class2.status_show(Me, "", True)
+            Dim cls As New Class_sql_copy
+            cls.status_show(Me, "", True)
 
             ' Übergabe der Einstellungen des Formulars aus an die Klasse
-            If class2.set_from_einstellungen_copy() = False Then
+            If cls.set_from_einstellungen_copy() = False Then
                 Exit Sub
             End If
 
             ' Aufruf Routine check
-            class2.cForm = Me
+            cls.cForm = Me
             ' Saving validates the source database, destination database, restore filename and
             ' file copy settings, but not the backup folder.
-            class2.cMessage_show = True
-            class2.cCheck_Source_only = False
-            class2.cCheck_Source_Database = True
-            class2.cCheck_Source_Backup_Folder = False
-            class2.cCheck_Destination_Database = True
-            class2.cCheck_destination_Restore_Filename = True
-            class2.cCheck_File_copy = True
+            cls.cMessage_show = True
+            cls.cCheck_Source_only = False
+            cls.cCheck_Source_Database = True
+            cls.cCheck_Source_Backup_Folder = False
+            cls.cCheck_Destination_Database = True
+            cls.cCheck_destination_Restore_Filename = True
+            cls.cCheck_File_copy = True
 
 
-            If class2.check() = False Then
-                'Das Ergebnis von class2.check() gibt an, ob die Werte korrekt (ex vorhanden, Formate ...) sind - Meldung wird in der Routine check geschrieben.
+            If cls.check() = False Then
+                'Das Ergebnis von cls.check() gibt an, ob die Werte korrekt (ex vorhanden, Formate ...) sind - Meldung wird in der Routine check geschrieben.
                 Exit Sub
             End If
 
-            Dim cserver = class2.cGet_Server
-            Dim cinstance = class2.cGet_Instance
-            Dim cdatabase = class2.cGet_Database
-            Dim cwindowsauthentication = class2.cGet_WindowsAuthentication
-            Dim csql_user = class2.cGet_SQL_User
-            Dim csql_pwd = class2.cGet_SQL_pwd
+            Dim cserver = cls.cGet_Server
+            Dim cinstance = cls.cGet_Instance
+            Dim cdatabase = cls.cGet_Database
+            Dim cwindowsauthentication = cls.cGet_WindowsAuthentication
+            Dim csql_user = cls.cGet_SQL_User
+            Dim csql_pwd = cls.cGet_SQL_pwd
 
             ' This runs after check() and before saving, so the answer given here is what gets
             ' stored. With YesNo, any answer other than No sets the option.
@@ -112,7 +112,7 @@ Public Class Einstellungen_copy
                 error_description = ""
                 class_h_db.db_execute(sql, False)
                 If error_description <> "" Then
-                    class1.status_show(Me, error_description, True)
+                    c_einstellungen.status_show(Me, error_description, True)
                     Exit Sub
                 End If
                 ' A retry after a failed step below saves into this row instead of adding another.
@@ -126,7 +126,7 @@ Public Class Einstellungen_copy
             dt = class_h_db.db_to_dt("select * from copy where id =" & copy_id, False, "")
             If error_description <> "" Then
                 myerror = "Beim Laden des Copy-Eintrags ist ein Fehler aufgetreten" & " (" + error_description + ")."
-                class1.status_show(Me, myerror, True)
+                c_einstellungen.status_show(Me, myerror, True)
                 Exit Sub
             End If
 
@@ -138,7 +138,7 @@ Public Class Einstellungen_copy
             Dim message3 As String = ""
             Dim ret_dt_save = class_h_Form.dt_save(Me, dt, -1, excludeFields, False, "Speichern", message3)
             If ret_dt_save = False Then
-                class1.status_show(Me, message3, True)
+                c_einstellungen.status_show(Me, message3, True)
                 Exit Sub
             End If
 
@@ -166,18 +166,18 @@ Public Class Einstellungen_copy
             End If
 
             If class_h_db.dt_to_db(dt, "copy", "ID") = False Then
-                class1.status_show(Me, error_description, True)
+                c_einstellungen.status_show(Me, error_description, True)
                 Exit Sub
             End If
 
-            class1.status_show(Me, "Eintrag wurde gespeichert.", False)
-            class1.status_ausblenden(Me, 1)
-            class1.copy_datagridview_view(copy_id)
+            c_einstellungen.status_show(Me, "Eintrag wurde gespeichert.", False)
+            c_einstellungen.status_ausblenden(Me, 1)
+            c_einstellungen.copy_datagridview_view(copy_id)
 
             ' Outside batch mode the main form's start button follows dt_copy_create. The button
             ' is only reconfigured and vstart_time_akt reset when it was disabled before.
             If vbatchmodus = False Then
-                If class2.dt_copy_create() = True Then
+                If cls.dt_copy_create() = True Then
                     If f.Button1.Enabled = False Then
                         Dim toolTip1 As New ToolTip()
                         vstart_time_akt = 0
@@ -197,7 +197,7 @@ Public Class Einstellungen_copy
             Close()
         Catch ex As Exception
             myerror = Err.Description
-            class1.status_show(Me, myerror, True)
+            c_einstellungen.status_show(Me, myerror, True)
         End Try
     End Sub
 
@@ -244,7 +244,7 @@ Public Class Einstellungen_copy
     End Sub
 
     Private Sub delete_btn_Click(sender As Object, e As EventArgs) Handles delete_btn.Click
-        Dim class1 As New Class_einstellungen
+        Dim c_einstellungen As New Class_einstellungen
         ' DefaultButton2 makes No the default, so pressing Enter does not delete.
         If MsgBox("Soll der Copy-Eintrag gelöscht werden?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "Eintrag löschen") = MsgBoxResult.No Then
             Exit Sub
@@ -261,17 +261,17 @@ Public Class Einstellungen_copy
             Dim sql = "delete * from copy where id = " & copy_id
             class_h_db.db_execute(sql, False)
             If error_description <> "" Then
-                class1.status_show(Me, error_description, True)
+                c_einstellungen.status_show(Me, error_description, True)
                 Exit Sub
             End If
-            class1.status_show(Me, "Eintrag wurde gelöscht.", False)
-            class1.status_ausblenden(Me, 1)
+            c_einstellungen.status_show(Me, "Eintrag wurde gelöscht.", False)
+            c_einstellungen.status_ausblenden(Me, 1)
 
             ' The deleted row no longer exists, so the grid is reloaded with 0.
-            class1.copy_datagridview_view(0)
+            c_einstellungen.copy_datagridview_view(0)
             Me.Close()
         Catch ex As Exception
-            class1.status_show(Me, Err.Description, True)
+            c_einstellungen.status_show(Me, Err.Description, True)
         End Try
     End Sub
 
@@ -292,15 +292,15 @@ Public Class Einstellungen_copy
     Private Sub Database_Determine_Click(sender As Object, e As EventArgs) Handles Database_Determine.Click
 
 
-        Dim class1 As New Class_einstellungen
+        Dim c_einstellungen As New Class_einstellungen
         Dim myerror As String
 
         Try
 
-            class1.status_show(Me, "", True)
+            c_einstellungen.status_show(Me, "", True)
 
-            Dim class2 As New Class_sql_copy
-            class2.status_show(Me, "Datenbanken ermitteln ...", False)
+            Dim cls As New Class_sql_copy
+            cls.status_show(Me, "Datenbanken ermitteln ...", False)
 
             Dim cserver = ""
             Dim cinstance = ""
@@ -315,35 +315,35 @@ Public Class Einstellungen_copy
 
 
             ' Übergabe der Einstellungen des Formulars aus an die Klasse
-            If class2.set_from_einstellungen_copy() = False Then
+            If cls.set_from_einstellungen_copy() = False Then
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
 
             ' Aufruf Routine check
-            class2.cForm = Me
-            class2.cMessage_show = True
+            cls.cForm = Me
+            cls.cMessage_show = True
             ' Only the source settings are validated, since only the source server is queried
             ' here.
-            class2.cCheck_Source_only = True
-            class2.cCheck_Source_Database = False
-            class2.cCheck_Source_Backup_Folder = False
-            class2.cCheck_Destination_Database = False
-            class2.cCheck_destination_Restore_Filename = False
+            cls.cCheck_Source_only = True
+            cls.cCheck_Source_Database = False
+            cls.cCheck_Source_Backup_Folder = False
+            cls.cCheck_Destination_Database = False
+            cls.cCheck_destination_Restore_Filename = False
 
-            If class2.check() = False Then
+            If cls.check() = False Then
                 Me.Cursor = Cursors.Default
-                'Das Ergebnis von class2.check() gibt an, ob die Werte korrekt (ex vorhanden, Formate ...) sind - Meldung wird in der Routine check geschrieben.
+                'Das Ergebnis von cls.check() gibt an, ob die Werte korrekt (ex vorhanden, Formate ...) sind - Meldung wird in der Routine check geschrieben.
                 Exit Sub
             End If
 
-            cserver = class2.cGet_Server
-            cinstance = class2.cGet_Instance
+            cserver = cls.cGet_Server
+            cinstance = cls.cGet_Instance
             ' No database name is passed; the listing covers the server as a whole.
             cdatabase = ""
-            cwindowsauthentication = class2.cGet_WindowsAuthentication
-            csql_user = class2.cGet_SQL_User
-            csql_pwd = class2.cGet_SQL_pwd
+            cwindowsauthentication = cls.cGet_WindowsAuthentication
+            csql_user = cls.cGet_SQL_User
+            csql_pwd = cls.cGet_SQL_pwd
 
             Dim cmd As New OleDb.OleDbCommand
             Try
@@ -353,7 +353,7 @@ Public Class Einstellungen_copy
                 dt = class_h_db_sql_server.list_db(cserver, cinstance, cdatabase, csql_user, csql_pwd)
                 If error_description <> "" Then
                     Me.Cursor = Cursors.Default
-                    class1.status_show(Me, error_description, True)
+                    c_einstellungen.status_show(Me, error_description, True)
                     Exit Sub
                 End If
 
@@ -392,7 +392,7 @@ Public Class Einstellungen_copy
                     f_einstellungen_copy_db.Left = Me.Left + 200
 
                     Me.Cursor = Cursors.Default
-                    class1.status_show(Me, "", False)
+                    c_einstellungen.status_show(Me, "", False)
                     f_einstellungen_copy_db.Show()
                     f_einstellungen_copy_db.Database_cbo.Focus()
                     ' This runs after Show, so the list opens on the visible form.
@@ -404,22 +404,22 @@ Public Class Einstellungen_copy
             Catch ex As Exception
                 Me.Cursor = Cursors.Default
                 myerror = Err.Description
-                class1.status_show(Me, myerror, True)
+                c_einstellungen.status_show(Me, myerror, True)
             End Try
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
             myerror = Err.Description
-            class1.status_show(Me, myerror, True)
+            c_einstellungen.status_show(Me, myerror, True)
         End Try
 
     End Sub
 
     Private Sub destination_server_gleich_rb_CheckedChanged(sender As Object, e As EventArgs) Handles destination_server_gleich_rb.CheckedChanged
         Try
-            Dim class1 As New Class_einstellungen
+            Dim c_einstellungen As New Class_einstellungen
             If destination_server_gleich_rb.Focused Then
-                class1.einstellungen_copy_view()
+                c_einstellungen.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -428,7 +428,7 @@ Public Class Einstellungen_copy
 
     Private Sub destination_server_anderer_rb_CheckedChanged(sender As Object, e As EventArgs) Handles destination_server_anderer_rb.CheckedChanged
         Try
-            Dim class1 As New Class_einstellungen
+            Dim c_einstellungen As New Class_einstellungen
             If destination_server_anderer_rb.Focused Then
                 Try
                     If destination_server_anderer_rb.Checked Then
@@ -445,7 +445,7 @@ Public Class Einstellungen_copy
 
                 End Try
 
-                class1.einstellungen_copy_view()
+                c_einstellungen.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -454,9 +454,9 @@ Public Class Einstellungen_copy
 
     Private Sub Destination_Anmeldung_windows_rb_CheckedChanged(sender As Object, e As EventArgs) Handles Destination_Anmeldung_windows_rb.CheckedChanged
         Try
-            Dim class1 As New Class_einstellungen
+            Dim c_einstellungen As New Class_einstellungen
             If Destination_Anmeldung_windows_rb.Focused Then
-                class1.einstellungen_copy_view()
+                c_einstellungen.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -465,9 +465,9 @@ Public Class Einstellungen_copy
 
     Private Sub destination_Anmeldung_user_rb_CheckedChanged(sender As Object, e As EventArgs) Handles destination_Anmeldung_user_rb.CheckedChanged
         Try
-            Dim class1 As New Class_einstellungen
+            Dim c_einstellungen As New Class_einstellungen
             If destination_Anmeldung_user_rb.Focused Then
-                class1.einstellungen_copy_view()
+                c_einstellungen.einstellungen_copy_view()
             End If
         Catch ex As Exception
 
@@ -478,8 +478,8 @@ Public Class Einstellungen_copy
 
 
         Try
-            Dim class2 As New Class_sql_copy
-            class2.status_show(Me, "SQL-Server ermitteln ...", False)
+            Dim cls As New Class_sql_copy
+            cls.status_show(Me, "SQL-Server ermitteln ...", False)
 
             Dim cserver = ""
             Dim cinstance = ""
@@ -494,36 +494,36 @@ Public Class Einstellungen_copy
             Application.DoEvents()
 
             ' Übergabe der Einstellungen des Formulars aus an die Klasse
-            If class2.set_from_einstellungen_copy() = False Then
+            If cls.set_from_einstellungen_copy() = False Then
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
 
             ' Aufruf Routine check
-            class2.cForm = Me
-            class2.cMessage_show = True
-            class2.cCheck_Source_only = False
-            class2.cCheck_Source_Database = False
-            class2.cCheck_Source_Backup_Folder = False
-            class2.cCheck_Destination_Database = False
-            class2.cCheck_destination_Restore_Filename = False
-            class2.cCheck_File_copy = False
-            If class2.check() = False Then
+            cls.cForm = Me
+            cls.cMessage_show = True
+            cls.cCheck_Source_only = False
+            cls.cCheck_Source_Database = False
+            cls.cCheck_Source_Backup_Folder = False
+            cls.cCheck_Destination_Database = False
+            cls.cCheck_destination_Restore_Filename = False
+            cls.cCheck_File_copy = False
+            If cls.check() = False Then
                 Me.Cursor = Cursors.Default
-                'Das Ergebnis von class2.check() gibt an, ob die Werte korrekt (ex vorhanden, Formate ...) sind - Meldung wird in der Routine check geschrieben.
+                'Das Ergebnis von cls.check() gibt an, ob die Werte korrekt (ex vorhanden, Formate ...) sind - Meldung wird in der Routine check geschrieben.
                 Exit Sub
             End If
 
-            cserver = class2.cGet_Server
-            cinstance = class2.cGet_Instance
-            cdatabase = class2.cGet_Database
-            cwindowsauthentication = class2.cGet_WindowsAuthentication
-            csql_user = class2.cGet_SQL_User
-            csql_pwd = class2.cGet_SQL_pwd
+            cserver = cls.cGet_Server
+            cinstance = cls.cGet_Instance
+            cdatabase = cls.cGet_Database
+            cwindowsauthentication = cls.cGet_WindowsAuthentication
+            csql_user = cls.cGet_SQL_User
+            csql_pwd = cls.cGet_SQL_pwd
 
-            csource_database = class2.cSource_Database
+            csource_database = cls.cSource_Database
 
-            ' This replaces the database read from class2 just above; the file listing is queried
+            ' This replaces the database read from cls just above; the file listing is queried
             ' with Master.
             cdatabase = "Master"
 
@@ -534,7 +534,7 @@ Public Class Einstellungen_copy
                 dt = class_h_db_sql_server.list_db_info_files(cserver, cinstance, cdatabase, csql_user, csql_pwd)
                 If error_description <> "" Then
                     Me.Cursor = Cursors.Default
-                    class2.status_show(Me, error_description, True)
+                    cls.status_show(Me, error_description, True)
                     Exit Sub
                 End If
 
@@ -574,7 +574,7 @@ Public Class Einstellungen_copy
                     End With
 
                     Me.Cursor = Cursors.Default
-                    class2.status_show(Me, "", False)
+                    cls.status_show(Me, "", False)
                     f_einstellungen_copy_db_new.Show()
                 Catch ex As Exception
 
@@ -583,7 +583,7 @@ Public Class Einstellungen_copy
             Catch ex As Exception
                 Me.Cursor = Cursors.Default
                 Dim myerror = Err.Description
-                class2.status_show(Me, myerror, True)
+                cls.status_show(Me, myerror, True)
                 Exit Sub
             End Try
 
@@ -594,13 +594,13 @@ Public Class Einstellungen_copy
     End Sub
 
     Private Sub Destination_Database_determine_Click(sender As Object, e As EventArgs) Handles Destination_Database_determine.Click
-        Dim class1 As New Class_einstellungen
+        Dim c_einstellungen As New Class_einstellungen
         Dim myerror As String
         Try
-            class1.status_show(Me, "", True)
+            c_einstellungen.status_show(Me, "", True)
 
-            Dim class2 As New Class_sql_copy
-            class2.status_show(Me, "Datenbanken ermitteln ...", False)
+            Dim cls As New Class_sql_copy
+            cls.status_show(Me, "Datenbanken ermitteln ...", False)
 
             Dim cserver = ""
             Dim cinstance = ""
@@ -613,33 +613,33 @@ Public Class Einstellungen_copy
             Application.DoEvents()
 
             ' Übergabe der Einstellungen des Formulars aus an die Klasse
-            If class2.set_from_einstellungen_copy() = False Then
+            If cls.set_from_einstellungen_copy() = False Then
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
 
             ' Aufruf Routine check
-            class2.cForm = Me
-            class2.cMessage_show = True
-            class2.cCheck_Source_only = False
-            class2.cCheck_Source_Database = False
-            class2.cCheck_Source_Backup_Folder = False
-            class2.cCheck_Destination_Database = False
-            class2.cCheck_destination_Restore_Filename = False
-            class2.cCheck_File_copy = False
+            cls.cForm = Me
+            cls.cMessage_show = True
+            cls.cCheck_Source_only = False
+            cls.cCheck_Source_Database = False
+            cls.cCheck_Source_Backup_Folder = False
+            cls.cCheck_Destination_Database = False
+            cls.cCheck_destination_Restore_Filename = False
+            cls.cCheck_File_copy = False
 
-            If class2.check() = False Then
+            If cls.check() = False Then
                 Me.Cursor = Cursors.Default
-                'Das Ergebnis von class2.check() gibt an, ob die Werte korrekt (ex vorhanden, Formate ...) sind - Meldung wird in der Routine check geschrieben.
+                'Das Ergebnis von cls.check() gibt an, ob die Werte korrekt (ex vorhanden, Formate ...) sind - Meldung wird in der Routine check geschrieben.
                 Exit Sub
             End If
 
-            cserver = class2.cGet_Server
-            cinstance = class2.cGet_Instance
+            cserver = cls.cGet_Server
+            cinstance = cls.cGet_Instance
             cdatabase = ""
-            cwindowsauthentication = class2.cGet_WindowsAuthentication
-            csql_user = class2.cGet_SQL_User
-            csql_pwd = class2.cGet_SQL_pwd
+            cwindowsauthentication = cls.cGet_WindowsAuthentication
+            csql_user = cls.cGet_SQL_User
+            csql_pwd = cls.cGet_SQL_pwd
 
             Dim cmd As New OleDb.OleDbCommand
             Try
@@ -648,7 +648,7 @@ Public Class Einstellungen_copy
                 dt = class_h_db_sql_server.list_db(cserver, cinstance, cdatabase, csql_user, csql_pwd)
                 If error_description <> "" Then
                     Me.Cursor = Cursors.Default
-                    class1.status_show(Me, error_description, True)
+                    c_einstellungen.status_show(Me, error_description, True)
                     Exit Sub
                 End If
 
@@ -679,7 +679,7 @@ Public Class Einstellungen_copy
                     f_einstellungen_copy_db.Left = Me.Left + 200
 
                     Me.Cursor = Cursors.Default
-                    class2.status_show(Me, "", False)
+                    cls.status_show(Me, "", False)
                     f_einstellungen_copy_db.Show()
                 Catch ex As Exception
 
@@ -688,20 +688,20 @@ Public Class Einstellungen_copy
             Catch ex As Exception
                 Me.Cursor = Cursors.Default
                 myerror = Err.Description
-                class1.status_show(Me, myerror, True)
+                c_einstellungen.status_show(Me, myerror, True)
             End Try
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
             myerror = Err.Description
-            class1.status_show(Me, myerror, True)
+            c_einstellungen.status_show(Me, myerror, True)
 
         End Try
     End Sub
 
     Private Sub file_copy_CheckedChanged(sender As Object, e As EventArgs) Handles file_copy.CheckedChanged
         Try
-            Dim class1 As New Class_einstellungen
+            Dim c_einstellungen As New Class_einstellungen
             ' Only a user click fills the defaults; setting Checked from code does not, because
             ' the box is not focused then.
             If file_copy.Focused Then
@@ -727,7 +727,7 @@ Public Class Einstellungen_copy
                         End If
                     End If
                 End If
-                class1.einstellungen_copy_view()
+                c_einstellungen.einstellungen_copy_view()
             End If
 
         Catch ex As Exception

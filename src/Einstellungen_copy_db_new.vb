@@ -8,9 +8,9 @@ Public Class Einstellungen_copy_db_new
         Dim fehler_msg As String
         Dim feld_control As Control
         Dim text_str As String
-        Dim class_ein As New Class_einstellungen
+        Dim c_einstellungen As New Class_einstellungen
         ' Clears any message left from an earlier attempt.
-        class_ein.status_show(Me, "", True)
+        c_einstellungen.status_show(Me, "", True)
 
         Dim server_str As String = ""
         Dim instance_str As String = ""
@@ -26,14 +26,14 @@ Public Class Einstellungen_copy_db_new
             feld_control = Class_h_form_controls.control_get_by_name(Me, feld_name)
             If IsNothing(feld_control) Then
                 fehler_msg = "Das Feld '" & feld_name & "' wurde nicht gefunden."
-                class_ein.status_show(Me, fehler_msg, True)
+                c_einstellungen.status_show(Me, fehler_msg, True)
                 Exit Sub
             End If
 
             text_str = Class_h_form_controls.textbox_nz(feld_control, "")
             If text_str = "" Then
                 fehler_msg = "Es wurde keine Datenbank eingegeben."
-                class_ein.status_show(Me, fehler_msg, True)
+                c_einstellungen.status_show(Me, fehler_msg, True)
                 feld_control.Focus()
                 Exit Sub
             End If
@@ -46,7 +46,7 @@ Public Class Einstellungen_copy_db_new
             feld_control = Class_h_form_controls.control_get_by_name(allgemein.f_einstellungen_copy, feld_name)
             If IsNothing(feld_control) Then
                 fehler_msg = "Das Feld '" & feld_name & "' wurde nicht gefunden."
-                class_ein.status_show(Me, fehler_msg, True)
+                c_einstellungen.status_show(Me, fehler_msg, True)
                 Exit Sub
             End If
 
@@ -65,7 +65,7 @@ Public Class Einstellungen_copy_db_new
                 text_str = Class_h_form_controls.textbox_nz(feld_control, "")
                 If text_str = "" Then
                     fehler_msg = "Es wurde kein Server eingegeben."
-                    class_ein.status_show(Me, fehler_msg, True)
+                    c_einstellungen.status_show(Me, fehler_msg, True)
                     Exit Sub
                 End If
 
@@ -75,7 +75,7 @@ Public Class Einstellungen_copy_db_new
                 feld_control = Class_h_form_controls.control_get_by_name(allgemein.f_einstellungen_copy, feld_name)
                 If IsNothing(feld_control) Then
                     fehler_msg = "Das Feld '" & feld_name & "' wurde nicht gefunden."
-                    class_ein.status_show(Me, fehler_msg, True)
+                    c_einstellungen.status_show(Me, fehler_msg, True)
                     Exit Sub
                 End If
 
@@ -89,7 +89,7 @@ Public Class Einstellungen_copy_db_new
                 If database_str = source_db_str Then
 
                     fehler_msg = "Der Datenbankname ist derselbe wie der Quell-Datenbankname."
-                    class_ein.status_show(Me, fehler_msg, True)
+                    c_einstellungen.status_show(Me, fehler_msg, True)
                     feld_control.Focus()
                     Exit Sub
 
@@ -103,14 +103,14 @@ Public Class Einstellungen_copy_db_new
                     feld_control = Class_h_form_controls.control_get_by_name(allgemein.f_einstellungen_copy, feld_name)
                     If IsNothing(feld_control) Then
                         fehler_msg = "Das Feld '" & feld_name & "' wurde nicht gefunden."
-                        class_ein.status_show(Me, fehler_msg, True)
+                        c_einstellungen.status_show(Me, fehler_msg, True)
                         Exit Sub
                     End If
 
                     text_str = Class_h_form_controls.textbox_nz(feld_control, "")
                     If text_str = "" Then
                         fehler_msg = "Es wurde kein Benutzername (SQL-Server) eingegeben."
-                        class_ein.status_show(Me, fehler_msg, True)
+                        c_einstellungen.status_show(Me, fehler_msg, True)
                         Exit Sub
                     End If
 
@@ -120,14 +120,14 @@ Public Class Einstellungen_copy_db_new
                     feld_control = Class_h_form_controls.control_get_by_name(allgemein.f_einstellungen_copy, feld_name)
                     If IsNothing(feld_control) Then
                         fehler_msg = "Das Feld '" & feld_name & "' wurde nicht gefunden."
-                        class_ein.status_show(Me, fehler_msg, True)
+                        c_einstellungen.status_show(Me, fehler_msg, True)
                         Exit Sub
                     End If
 
                     text_str = Class_h_form_controls.textbox_nz(feld_control, "")
                     If text_str = "" Then
                         fehler_msg = "Es wurde kein Kennwort (SQL Server) eingegeben."
-                        class_ein.status_show(Me, fehler_msg, True)
+                        c_einstellungen.status_show(Me, fehler_msg, True)
                         Exit Sub
                     End If
 
@@ -143,7 +143,7 @@ Public Class Einstellungen_copy_db_new
                 text_str = Class_h_form_controls.textbox_nz(feld_control, "")
                 If text_str = "" Then
                     fehler_msg = "Es wurde kein Server eingegeben."
-                    class_ein.status_show(Me, fehler_msg, True)
+                    c_einstellungen.status_show(Me, fehler_msg, True)
                     Exit Sub
                 End If
 
@@ -153,7 +153,7 @@ Public Class Einstellungen_copy_db_new
                 feld_control = Class_h_form_controls.control_get_by_name(allgemein.f_einstellungen_copy, feld_name)
                 If IsNothing(feld_control) Then
                     fehler_msg = "Das Feld '" & feld_name & "' wurde nicht gefunden."
-                    class_ein.status_show(Me, fehler_msg, True)
+                    c_einstellungen.status_show(Me, fehler_msg, True)
                     Exit Sub
                 End If
 
@@ -168,14 +168,14 @@ Public Class Einstellungen_copy_db_new
                     feld_control = Class_h_form_controls.control_get_by_name(allgemein.f_einstellungen_copy, feld_name)
                     If IsNothing(feld_control) Then
                         fehler_msg = "Das Feld '" & feld_name & "' wurde nicht gefunden."
-                        class_ein.status_show(Me, fehler_msg, True)
+                        c_einstellungen.status_show(Me, fehler_msg, True)
                         Exit Sub
                     End If
 
                     text_str = Class_h_form_controls.textbox_nz(feld_control, "")
                     If text_str = "" Then
                         fehler_msg = "Es wurde kein Benutzername (SQL-Server) eingegeben."
-                        class_ein.status_show(Me, fehler_msg, True)
+                        c_einstellungen.status_show(Me, fehler_msg, True)
                         Exit Sub
                     End If
 
@@ -185,14 +185,14 @@ Public Class Einstellungen_copy_db_new
                     feld_control = Class_h_form_controls.control_get_by_name(allgemein.f_einstellungen_copy, feld_name)
                     If IsNothing(feld_control) Then
                         fehler_msg = "Das Feld '" & feld_name & "' wurde nicht gefunden."
-                        class_ein.status_show(Me, fehler_msg, True)
+                        c_einstellungen.status_show(Me, fehler_msg, True)
                         Exit Sub
                     End If
 
                     text_str = Class_h_form_controls.textbox_nz(feld_control, "")
                     If text_str = "" Then
                         fehler_msg = "Es wurde kein Kennwort (SQL Server) eingegeben."
-                        class_ein.status_show(Me, fehler_msg, True)
+                        c_einstellungen.status_show(Me, fehler_msg, True)
                         Exit Sub
                     End If
 
@@ -211,14 +211,14 @@ Public Class Einstellungen_copy_db_new
                 feld_control = Class_h_form_controls.control_get_by_name(Me, feld_name)
                 If IsNothing(feld_control) Then
                     fehler_msg = "Das Feld '" & feld_name & "' wurde nicht gefunden."
-                    class_ein.status_show(Me, fehler_msg, True)
+                    c_einstellungen.status_show(Me, fehler_msg, True)
                     Exit Sub
                 End If
 
                 text_str = Class_h_form_controls.textbox_nz(feld_control, "")
                 If text_str = "" Then
                     fehler_msg = "Es wurde keine Verzeichnis eingegeben."
-                    class_ein.status_show(Me, fehler_msg, True)
+                    c_einstellungen.status_show(Me, fehler_msg, True)
                     feld_control.Focus()
                     Exit Sub
                 End If
@@ -246,14 +246,14 @@ Public Class Einstellungen_copy_db_new
             ' so the field is cleared first; a leftover message would abort a good run.
             Class_h.error_description = ""
 
-            class_ein.status_show(Me, "Bestehende Datenbanken am Server '" & server_str & "' ermitteln ...", False)
+            c_einstellungen.status_show(Me, "Bestehende Datenbanken am Server '" & server_str & "' ermitteln ...", False)
 
             datatable_destin_db = Class_h_db_sql_server.list_db(server_str, instance_str, "", sql_user_str, sql_pwd_str)
             If Class_h.error_description <> "" Then
 
                 Me.Cursor = Cursors.Default
                 fehler_msg = Class_h.error_description
-                class_ein.status_show(Me, fehler_msg, True)
+                c_einstellungen.status_show(Me, fehler_msg, True)
                 Exit Sub
 
             End If
@@ -270,12 +270,12 @@ Public Class Einstellungen_copy_db_new
             If dataview_destin_db.Count > 0 Then
                 Me.Cursor = Cursors.Default
                 fehler_msg = "Die Datenbank '" & database_str & "' ist am Server '" & server_str & "' bereits vorhanden."
-                class_ein.status_show(Me, fehler_msg, True)
+                c_einstellungen.status_show(Me, fehler_msg, True)
                 Exit Sub
             End If
 
             Me.Cursor = Cursors.Default
-            class_ein.status_show(Me, "", False)
+            c_einstellungen.status_show(Me, "", False)
             ' 4 + 32 is Yes/No buttons with the question icon; answering No stops before anything
             ' is created.
             If MsgBox("Soll die Datenbank '" & database_str & "' am Server '" & server_str & "' angelegt werden?", 0 + 4 + 32, "Datenbank erstellen") = MsgBoxResult.No Then
@@ -284,7 +284,7 @@ Public Class Einstellungen_copy_db_new
 
             End If
 
-            class_ein.status_show(Me, "Datenbank '" & database_str & "' erstellen ....", False)
+            c_einstellungen.status_show(Me, "Datenbank '" & database_str & "' erstellen ....", False)
 
             Me.Cursor = Cursors.WaitCursor
 
@@ -330,7 +330,7 @@ Public Class Einstellungen_copy_db_new
             End Try
 
             Me.Cursor = Cursors.Default
-            class_ein.status_show(Me, "", False)
+            c_einstellungen.status_show(Me, "", False)
             MsgBox("Die Datenbank '" & database_str & "' wurde am Server '" & server_str & "' angelegt.", 0 + 64, "Datenbank erstellen")
 
             ' Close does not leave the handler, so the lines after it still run and hand the new
@@ -346,7 +346,7 @@ Public Class Einstellungen_copy_db_new
             ' The error may occur while the wait cursor is shown, so it is reset before the
             ' message is displayed.
             Me.Cursor = Cursors.Default
-            class_ein.status_show(Me, Err.Description, True)
+            c_einstellungen.status_show(Me, Err.Description, True)
 
         End Try
 

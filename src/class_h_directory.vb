@@ -60,7 +60,7 @@ Public Class class_h_directory
 
         xerg = ""
         Try
-            Dim x_col As New Class_Allgemein
+            Dim c_allgemein As New Class_Allgemein
 
             ' A trailing backslash is stripped first so InStrRev finds the separator before the
             ' last name. When a parent is returned it ends in a backslash, e.g. "C:\data\sub\"
@@ -75,7 +75,7 @@ Public Class class_h_directory
                 xpos = 3
             End If
 
-            If x_col.instr_count(xverz, "\") > xpos Then
+            If c_allgemein.instr_count(xverz, "\") > xpos Then
                 xerg = Left(xverz, InStrRev(xverz, "\"))
             Else
                 xerg = ""
