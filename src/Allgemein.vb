@@ -384,8 +384,8 @@ Module allgemein
             destination1 = destination1 & "(" & "Port " & destination_Port & ")"
         End If
 
-        Dim Source_File_Data As String = ""
-        Dim Source_File_Log As String = ""
+        Dim Destination_File_Data As String = ""
+        Dim Destination_File_Log As String = ""
 
         Dim dauer As TimeSpan
         ' Total duration starts after the checks, so it covers connecting, backup, copy, restore,
@@ -569,11 +569,11 @@ Module allgemein
         ' ("filename"), unlike the logical names ("name") read from the source earlier. The
         ' destination database must therefore already exist with exactly one data file and one log
         ' file.
-        Source_File_Data = class_h_db.nz(dt_file, 0, "filename", 0)
-        Source_File_Log = class_h_db.nz(dt_file, 1, "filename", 0)
-        If Source_File_Data = "" Or Source_File_Log = "" Then
+        Destination_File_Data = class_h_db.nz(dt_file, 0, "filename", 0)
+        Destination_File_Log = class_h_db.nz(dt_file, 1, "filename", 0)
+        If Destination_File_Data = "" Or Destination_File_Log = "" Then
             dt_copy.Rows(xrow).Item("error") = True
-            Error_message = "Ermitteln der Datenbankdateien (Ziel): Data=" & Source_File_Data & ", Log=" & Source_File_Log
+            Error_message = "Ermitteln der Datenbankdateien (Ziel): Data=" & Destination_File_Data & ", Log=" & Destination_File_Log
             dt_copy.Rows(xrow).Item("message") = Error_message
             cls.status_fehler_show(f, Error_message, True)
             dt_copy.AcceptChanges()
@@ -689,8 +689,8 @@ Module allgemein
             ' target database's files are overwritten in place; REPLACE lets the restore overwrite
             ' that database.
             command = "RESTORE DATABASE [" & Replace(Destination_Database, "]", "]]") & "] FROM DISK = N'" & Replace(destination_Restore_Filename, "'", "''") & "' "
-            command = command & " WITH MOVE N'" & Replace(file_data, "'", "''") & "' TO N'" & Replace(Source_File_Data, "'", "''") & "',"
-            command = command & " MOVE N'" & Replace(file_log, "'", "''") & "' TO N'" & Replace(Source_File_Log, "'", "''") & "'"
+            command = command & " WITH MOVE N'" & Replace(file_data, "'", "''") & "' TO N'" & Replace(Destination_File_Data, "'", "''") & "',"
+            command = command & " MOVE N'" & Replace(file_log, "'", "''") & "' TO N'" & Replace(Destination_File_Log, "'", "''") & "'"
             command = command & " ,NOUNLOAD, REPLACE"
 
             cmd.CommandText = command
@@ -907,7 +907,7 @@ ENDE:
 
         Try
             Dim mail_body As String
-            Dim mail_body_oideserver As String = ""
+            Dim mail_body_oldserver As String = ""
             Dim mail_body_database As String = ""
             Dim productname As String = ""
             Dim Computername As String
@@ -937,9 +937,9 @@ ENDE:
                 ' A server heading is written whenever the source name changes from the previous
                 ' row, compared without case. Rows from one server only share a heading when they
                 ' are next to each other.
-                If LCase(drl.Item("Source_name")) <> mail_body_oideserver Then
-                    mail_body_oideserver = LCase(drl.Item("Source_name"))
-                    Computername = mail_body_oideserver
+                If LCase(drl.Item("Source_name")) <> mail_body_oldserver Then
+                    mail_body_oldserver = LCase(drl.Item("Source_name"))
+                    Computername = mail_body_oldserver
                     ' "localhost" is replaced by the computer name so the mail shows which machine
                     ' was meant.
                     If LCase(Computername) = "localhost" Then

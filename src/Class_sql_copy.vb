@@ -475,7 +475,6 @@ check_Destination_Database:
     Public Function set_from_dt_copy(xrow As Integer) As Boolean
         Dim status_name As String = ""
         Dim ergebnis As Boolean = False
-        Dim sourc As String
         Dim ergebnis_string As String = ""
         Try
             ' Clears the status line first so an error from the previous row is not left on
@@ -744,7 +743,6 @@ check_Destination_Database:
     Public Function set_from_einstellungen_copy() As Boolean
         Dim status_name As String = ""
         Dim ergebnis As Boolean = False
-        Dim sourc As String
         Dim ergebnis_string As String = ""
         Dim cFeld As System.Windows.Forms.Control
         Dim cTextbox As System.Windows.Forms.TextBox
@@ -754,8 +752,8 @@ check_Destination_Database:
             status_name = "source_Server"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -764,8 +762,8 @@ check_Destination_Database:
             status_name = "source_Instance"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -774,8 +772,8 @@ check_Destination_Database:
             status_name = "source_Database"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -789,8 +787,8 @@ check_Destination_Database:
                 status_name = "source_SQL_User"
                 cFeld = control_get_by_name(f_einstellungen_copy, status_name)
                 If IsNothing(cFeld) Then
-                    sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                    status_show(f_einstellungen_copy, sourc, True)
+                    ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                    status_show(f_einstellungen_copy, ergebnis_string, True)
                     GoTo ende_1
                 End If
                 cTextbox = cFeld
@@ -799,8 +797,8 @@ check_Destination_Database:
                 status_name = "source_SQL_pwd"
                 cFeld = control_get_by_name(f_einstellungen_copy, status_name)
                 If IsNothing(cFeld) Then
-                    sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                    status_show(f_einstellungen_copy, sourc, True)
+                    ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                    status_show(f_einstellungen_copy, ergebnis_string, True)
                     GoTo ende_1
                 End If
                 cTextbox = cFeld
@@ -812,8 +810,8 @@ check_Destination_Database:
             status_name = "source_Backup_Folder"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -822,8 +820,8 @@ check_Destination_Database:
             status_name = "source_Backup_Filename"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -837,8 +835,8 @@ check_Destination_Database:
             status_name = "Destination_Server"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -847,8 +845,8 @@ check_Destination_Database:
             status_name = "Destination_Instance"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -857,8 +855,8 @@ check_Destination_Database:
             status_name = "Destination_Database"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -870,8 +868,8 @@ check_Destination_Database:
                 status_name = "Destination_SQL_User"
                 cFeld = control_get_by_name(f_einstellungen_copy, status_name)
                 If IsNothing(cFeld) Then
-                    sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                    status_show(f_einstellungen_copy, sourc, True)
+                    ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                    status_show(f_einstellungen_copy, ergebnis_string, True)
                     GoTo ende_1
                 End If
                 cTextbox = cFeld
@@ -880,8 +878,8 @@ check_Destination_Database:
                 status_name = "Destination_SQL_pwd"
                 cFeld = control_get_by_name(f_einstellungen_copy, status_name)
                 If IsNothing(cFeld) Then
-                    sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                    status_show(f_einstellungen_copy, sourc, True)
+                    ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                    status_show(f_einstellungen_copy, ergebnis_string, True)
                     GoTo ende_1
                 End If
                 cTextbox = cFeld
@@ -893,8 +891,8 @@ check_Destination_Database:
             status_name = "Destination_Restore_Filename"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -904,8 +902,8 @@ check_Destination_Database:
             status_name = "Destination_User_restore"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cCheckbox = cFeld
@@ -915,8 +913,8 @@ check_Destination_Database:
             status_name = "file_copy_delete_after_backup"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cCheckbox = cFeld
@@ -926,8 +924,8 @@ check_Destination_Database:
             status_name = "File_copy"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cCheckbox = cFeld
@@ -936,8 +934,8 @@ check_Destination_Database:
             status_name = "File_source"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -946,8 +944,8 @@ check_Destination_Database:
             status_name = "File_destination"
             cFeld = control_get_by_name(f_einstellungen_copy, status_name)
             If IsNothing(cFeld) Then
-                sourc = "Das Feld '" & status_name & "' wurde nicht gefunden."
-                status_show(f_einstellungen_copy, sourc, True)
+                ergebnis_string = "Das Feld '" & status_name & "' wurde nicht gefunden."
+                status_show(f_einstellungen_copy, ergebnis_string, True)
                 GoTo ende_1
             End If
             cTextbox = cFeld
@@ -955,8 +953,8 @@ check_Destination_Database:
 
             ergebnis = True
         Catch ex As Exception
-            sourc = "Beim Ermitteln der Werte (Feld '" & status_name & "')  ist ein Fehler aufgetreten (" & Err.Description & ")."
-            status_show(f_einstellungen_copy, sourc, True)
+            ergebnis_string = "Beim Ermitteln der Werte (Feld '" & status_name & "')  ist ein Fehler aufgetreten (" & Err.Description & ")."
+            status_show(f_einstellungen_copy, ergebnis_string, True)
         End Try
 ende_1:
         Return ergebnis

@@ -73,12 +73,12 @@ Module h
                                 ByVal xbcc As String, ByVal xsubject As String, ByVal xhtml As Boolean,
                                 ByVal xbody As String, ByVal ximportance As Boolean) As Boolean
 
-        Dim dt As New DataTable, sql As String, SmtpClient_ As System.Net.Mail.SmtpClient,
-            MailMessage_ As System.Net.Mail.MailMessage, targetMailAddress As System.Net.Mail.MailAddress,
+        Dim dt As New DataTable, SmtpClient_ As System.Net.Mail.SmtpClient,
+            MailMessage_ As System.Net.Mail.MailMessage,
             fromMailAddress As System.Net.Mail.MailAddress, SMTP_server As String, SMTP_server_port As Integer,
-            mail_user As String, mail_pwd As String, SMTP_SSL As Boolean, xto_, fo_ As String, p, zz As Integer,
+            mail_user As String, mail_pwd As String, SMTP_SSL As Boolean, xto_, xcc_ As String, zz As Integer,
             sql_copy As New Class_sql_copy,
-            net_cert As System.Net.NetworkCredential, my_mail_pos As Integer, shorttime_ As Boolean
+            net_cert As System.Net.NetworkCredential, my_mail_pos As Integer
 
         ' Only row 0 is used; with no rows the direct dt.Rows(0) access for SMTP_cc throws and the
         ' mail ends in the Catch.
@@ -135,7 +135,7 @@ Module h
 
             ' CC is split the same way, again at most six addresses.
             If xcc = "" AndAlso Not IsDBNull(dt.Rows(0).Item("SMTP_cc")) Then xcc = dt.Rows(0).Item("SMTP_cc")
-            fo_ = xcc
+            xcc_ = xcc
             If xcc <> "" Then
                 'Wenn nur ein CC:
                 my_mail_pos = InStr(xcc, ";")
@@ -145,17 +145,17 @@ Module h
                     'sonst alle rausholen
                     xcc = Left(xcc, my_mail_pos - 1)
                     MailMessage_.CC.Add(Trim(xcc))
-                    fo_ = Mid(fo_, my_mail_pos + 1)
+                    xcc_ = Mid(xcc_, my_mail_pos + 1)
                     For zz = 1 To 5 'es können max. 5 Empfänger sein
-                        my_mail_pos = InStr(fo_, ";")
+                        my_mail_pos = InStr(xcc_, ";")
                         If my_mail_pos = 0 Then
-                            xcc = Mid(fo_, my_mail_pos + 1)
+                            xcc = Mid(xcc_, my_mail_pos + 1)
                             If Trim(xcc) <> "" Then MailMessage_.CC.Add(Trim(xcc))
                             Exit For
                         End If
-                        xcc = Left(fo_, my_mail_pos - 1)
+                        xcc = Left(xcc_, my_mail_pos - 1)
                         MailMessage_.CC.Add(Trim(xcc))
-                        fo_ = Mid(fo_, my_mail_pos + 1)
+                        xcc_ = Mid(xcc_, my_mail_pos + 1)
                     Next
                 End If
             End If
