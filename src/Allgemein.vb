@@ -238,7 +238,6 @@ Module allgemein
         vbatchmodus = h_db.nz(dt_einstellungen, 0, "batchmodus", True)
 
         Dim count As Integer
-        Dim drl As DataRow
 
         ' The SQL users of the settings are read for the orphaned-user repair, and the table
         ' sizes of an earlier run are dropped.
@@ -249,7 +248,6 @@ Module allgemein
         ' Each entry is copied on its own; a failure exits copy_01 for that row only, and the loop
         ' goes on with the next one.
         For count = 0 To dt_copy.Rows.Count - 1
-            drl = dt_copy.Rows(count)
             Call copy_01(count)
         Next
 
@@ -878,7 +876,6 @@ ENDE:
 
     Sub create_eventlog()
 
-        Dim dv As DataView = New DataView
         Dim x As Integer
         Dim drl As DataRow
 

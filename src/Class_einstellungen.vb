@@ -184,7 +184,6 @@ Public Class Class_einstellungen
             If f_einstellungen_copy.destination_server_gleich_rb.Checked = True Then
                 f_einstellungen_copy.destination_server.Enabled = False
                 f_einstellungen_copy.destination_Instance.Enabled = False
-                f_einstellungen_copy.destination_Instance.Enabled = False
                 f_einstellungen_copy.destination_anmeldung_gb.Enabled = False
                 f_einstellungen_copy.destination_SQL_User.Enabled = False
                 f_einstellungen_copy.destination_SQL_pwd.Enabled = False
@@ -197,7 +196,6 @@ Public Class Class_einstellungen
                 f_einstellungen_copy.destination_User_restore.Enabled = False
             Else
                 f_einstellungen_copy.destination_server.Enabled = True
-                f_einstellungen_copy.destination_Instance.Enabled = True
                 f_einstellungen_copy.destination_Instance.Enabled = True
                 f_einstellungen_copy.destination_anmeldung_gb.Enabled = True
 
@@ -437,7 +435,6 @@ Public Class Class_einstellungen
     ''' </summary>
     Public Sub status_ausblenden(f1 As Form, xsekunden As Integer)
         Try
-            control_get_by_name(f1, "Timer_status_ausblenden")
             Select Case LCase(f1.Name)
                 Case "einstellungen" : f_einstellungen.Timer_status_ausblenden.Interval = xsekunden * 1000 : f_einstellungen.Timer_status_ausblenden.Enabled = True
                 ' This is compared with the lowercased form name, so it matches only when f.Name

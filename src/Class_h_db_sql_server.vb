@@ -57,7 +57,6 @@ Public Class Class_h_db_sql_server
             xcommand = New Data.OleDb.OleDbCommand
             xcommand.Connection = xconnect
             xcommand.CommandType = CommandType.StoredProcedure
-            xcommand.CommandType = CommandType.StoredProcedure
             xcommand.Parameters.AddWithValue("@objname", xdb)
             xcommand.CommandText = "sp_helpdb"
             dbreader = xcommand.ExecuteReader
@@ -277,14 +276,13 @@ Public Class Class_h_db_sql_server
         Dim xconnect As System.Data.OleDb.OleDbConnection
         xconnect = New System.Data.OleDb.OleDbConnection
         Try
-            Dim xtable As New System.Data.DataTable
-            Dim xtable_temp As New System.Data.DataTable
+            Dim xtable As System.Data.DataTable
+            Dim xtable_temp As System.Data.DataTable
             ' When list_tables fails it returns Nothing, and the Columns.Add below then throws.
             ' The error ends in the Catch of this method.
             xtable = list_tables(xserver, xinstance, xdb, xuser, xpwd)
 
             Dim xcol As New System.Data.DataColumn
-            xcol = New System.Data.DataColumn
             xcol.ColumnName = "Server"
             xcol.DataType = System.Type.GetType("System.String")
             xtable.Columns.Add(xcol)

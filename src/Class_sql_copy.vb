@@ -64,8 +64,6 @@ Public Class Class_sql_copy
     Sub status_ausblenden(f1 As System.Windows.Forms.Form, xsekunden As Integer)
         '--- status nach x-Sekunden ausblenden
         Try
-            Dim ergebnis As System.Windows.Forms.Control
-            ergebnis = control_get_by_name(f1, "Timer_status_ausblenden")
             Select Case LCase(f1.Name)
                 Case "einstellungen"
                     f_einstellungen.Timer_status_ausblenden.Interval = xsekunden * 1000
@@ -600,7 +598,6 @@ check_Destination_Database:
 
             '## Zusatzfelder
             column = New DataColumn
-            column = New DataColumn
             column.ColumnName = "Error"
             column.DataType = Type.GetType("System.Boolean")
             dt_copy.Columns.Add(column)
@@ -712,7 +709,6 @@ check_Destination_Database:
                 Exit Function
             End If
 
-            column = New DataColumn
             'Zusatzfelder
             column = New DataColumn
             column.ColumnName = "Error"

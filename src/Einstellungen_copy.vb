@@ -77,13 +77,6 @@ Public Class Einstellungen_copy
                 Exit Sub
             End If
 
-            Dim cserver = cls.cGet_Server
-            Dim cinstance = cls.cGet_Instance
-            Dim cdatabase = cls.cGet_Database
-            Dim cwindowsauthentication = cls.cGet_WindowsAuthentication
-            Dim csql_user = cls.cGet_SQL_User
-            Dim csql_pwd = cls.cGet_SQL_pwd
-
             ' This runs after check() and before saving, so the answer given here is what gets
             ' stored. With YesNo, any answer other than No sets the option.
             If destination_server_anderer_rb.Checked Then
@@ -184,7 +177,7 @@ Public Class Einstellungen_copy
                         v_db_zugriff_fehler = False
                         f.Button1.Enabled = True
                         f.Button1.Text = "SQL Copy"
-                        f.Button1.Image = My.Resources.Resources.ResourceManager.GetObject("data_copy")
+                        f.Button1.Image = My.Resources.data_copy
                         toolTip1.SetToolTip(f.Button1, "Copy starten")
                     End If
                 Else
@@ -345,7 +338,6 @@ Public Class Einstellungen_copy
             csql_user = cls.cGet_SQL_User
             csql_pwd = cls.cGet_SQL_pwd
 
-            Dim cmd As New OleDb.OleDbCommand
             Try
 
                 Dim dt As New DataTable
@@ -527,7 +519,6 @@ Public Class Einstellungen_copy
             ' with Master.
             cdatabase = "Master"
 
-            Dim cmd As New OleDb.OleDbCommand
             Try
                 Dim dt As New DataTable
                 error_description = ""
@@ -641,7 +632,6 @@ Public Class Einstellungen_copy
             csql_user = cls.cGet_SQL_User
             csql_pwd = cls.cGet_SQL_pwd
 
-            Dim cmd As New OleDb.OleDbCommand
             Try
                 Dim dt As New DataTable
                 error_description = ""

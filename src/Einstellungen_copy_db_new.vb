@@ -320,11 +320,9 @@ Public Class Einstellungen_copy_db_new
             oleDbCommand_rep.Connection = oleDbConnection_rep
             oleDbCommand_rep.CommandText = sqlcmd_str
 
-            Dim int_affected_rows As Integer = 0
-
             ' The connection is closed whether the command succeeds or fails.
             Try
-                int_affected_rows = oleDbCommand_rep.ExecuteNonQuery()
+                oleDbCommand_rep.ExecuteNonQuery()
             Finally
                 oleDbConnection_rep.Close()
             End Try

@@ -36,11 +36,10 @@ Public Class Form1
             cls.status_fehler_show(Me, Err.Description, True)
         End Try
 
-        Dim toolTip1 As ToolTip = Class_sql_copy.toolTip1
         vstart_time_akt = 0
         Button1.Text = "SQL Copy"
         Button1.Image = My.Resources.data_copy
-        toolTip1.SetToolTip(Button1, "Copy starten")
+        Class_sql_copy.toolTip1.SetToolTip(Button1, "Copy starten")
         Button1.Enabled = True
         einstellungen_btn.Enabled = True
 

@@ -142,7 +142,7 @@ Public Class Class_h_Form
             ' Otherwise dt needs an ID column, or setting the filter throws and the outer handler
             ' reports it.
             If xid <> -1 Then
-               .RowFilter = "ID=" & CStr(xid)
+               .RowFilter = "ID=" & xid
             End If
          End With
 
@@ -213,14 +213,14 @@ Public Class Class_h_Form
                                     ' Setting Value outside Minimum..Maximum would throw. The
                                     ' check here produces a message that names the limit instead.
                                     If CDec(int) > num.Maximum Then
-                                       xerr_description = "Beim Laden des Feldes '" & column_name & "' ist ein Fehler aufgetreten (Wert '" & CStr(int) & "' zu hoch, max. '" & CStr(num.Maximum) & "')."
+                                       xerr_description = "Beim Laden des Feldes '" & column_name & "' ist ein Fehler aufgetreten (Wert '" & int & "' zu hoch, max. '" & num.Maximum & "')."
                                        dt_load = False
                                        If Not xsilent Then
                                           MsgBox(xerr_description, MsgBoxStyle.Critical, xcaption)
                                        End If
                                        Exit Function
                                     ElseIf CDec(int) < num.Minimum Then
-                                       xerr_description = "Beim Laden des Feldes '" & column_name & "' ist ein Fehler aufgetreten (Wert '" & CStr(int) & "' zu niedrig, min. '" & CStr(num.Minimum) & "')."
+                                       xerr_description = "Beim Laden des Feldes '" & column_name & "' ist ein Fehler aufgetreten (Wert '" & int & "' zu niedrig, min. '" & num.Minimum & "')."
                                        dt_load = False
                                        If Not xsilent Then
                                           MsgBox(xerr_description, MsgBoxStyle.Critical, xcaption)
@@ -337,7 +337,7 @@ Public Class Class_h_Form
          With dv
             .Table = dt
             If xid <> -1 Then
-               .RowFilter = "ID=" & CStr(xid)
+               .RowFilter = "ID=" & xid
             End If
          End With
 

@@ -121,7 +121,7 @@ Public Class class_h_file
             If size = 0 Then
                 size_get_to_text = ""
             Else
-                size_get_to_text = CStr(size) & " kB"
+                size_get_to_text = size & " kB"
             End If
         Else
             ' For example, 1,572,864 bytes is 1536 kB and shows "1.5 MB", with the decimal

@@ -153,8 +153,6 @@ Public Class einstellungen
         c_einstellungen.copy_bearbeiten(0, 0)
     End Sub
     Private Sub copy_datagridview_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles copy_datagridview.CellMouseEnter
-        Dim ColIndex As Integer = e.ColumnIndex
-        Dim RowIndex As Integer = e.RowIndex
         ' The row header has column index -1, which gives "" here.
         Dim columnName As String = New Class_Allgemein().gridview_get_columname(copy_datagridview, e.ColumnIndex)
         If columnName = "bearbeiten" Then
@@ -320,7 +318,6 @@ Public Class einstellungen
 
     Private Sub user_datagridview_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles user_datagridview.CellMouseEnter
         Dim ColIndex As Integer = e.ColumnIndex
-        Dim RowIndex As Integer = e.RowIndex
         ' Column 0 is the edit image column, so the hand cursor marks it as clickable.
         Select Case ColIndex
             Case 0
