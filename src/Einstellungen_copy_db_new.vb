@@ -276,9 +276,8 @@ Public Class Einstellungen_copy_db_new
 
             Me.Cursor = Cursors.Default
             c_einstellungen.status_show(Me, "", False)
-            ' 4 + 32 is Yes/No buttons with the question icon; answering No stops before anything
-            ' is created.
-            If MsgBox("Soll die Datenbank '" & database_str & "' am Server '" & server_str & "' angelegt werden?", 0 + 4 + 32, "Datenbank erstellen") = MsgBoxResult.No Then
+            ' Answering No stops before anything is created.
+            If MsgBox("Soll die Datenbank '" & database_str & "' am Server '" & server_str & "' angelegt werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Datenbank erstellen") = MsgBoxResult.No Then
 
                 Exit Sub
 
@@ -329,7 +328,7 @@ Public Class Einstellungen_copy_db_new
 
             Me.Cursor = Cursors.Default
             c_einstellungen.status_show(Me, "", False)
-            MsgBox("Die Datenbank '" & database_str & "' wurde am Server '" & server_str & "' angelegt.", 0 + 64, "Datenbank erstellen")
+            MsgBox("Die Datenbank '" & database_str & "' wurde am Server '" & server_str & "' angelegt.", MsgBoxStyle.Information, "Datenbank erstellen")
 
             ' Close does not leave the handler, so the lines after it still run and hand the new
             ' name to the main settings form as the destination database.
