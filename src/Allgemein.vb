@@ -272,7 +272,6 @@ Module allgemein
         Dim Source_instance As String = ""
         Dim Source_Port As String = "1433"
         Dim Source_Database As String = ""
-        Dim Source_WindowsAuthentication As String = ""
         Dim Source_SQL_User As String = ""
         Dim Source_SQL_pwd As String = ""
         Dim Source_Backup_Folder As String = ""
@@ -282,7 +281,6 @@ Module allgemein
         Dim destination_instance As String = ""
         Dim destination_Port As String = "1433"
         Dim Destination_Database As String = ""
-        Dim Destination_WindowsAuthentication As String = ""
         Dim Destination_SQL_User As String = ""
         Dim Destination_SQL_pwd As String = ""
         Dim destination_Restore_Filename As String = ""
@@ -345,7 +343,6 @@ Module allgemein
         Source_server = cls.cSource_Server
         Source_instance = cls.cSource_Instance
         Source_Database = cls.cSource_Database
-        Source_WindowsAuthentication = cls.cSource_WindowsAuthentication
         Source_SQL_User = cls.cSource_SQL_User
         Source_SQL_pwd = cls.cSource_SQL_pwd
         Source_Backup_Folder = cls.cSource_Backup_Folder
@@ -357,7 +354,6 @@ Module allgemein
         destination_server = cls.cDestination_Server
         destination_instance = cls.cDestination_Instance
         Destination_Database = cls.cDestination_Database
-        Destination_WindowsAuthentication = cls.cDestination_WindowsAuthentication
         Destination_SQL_User = cls.cDestination_SQL_User
         Destination_SQL_pwd = cls.cDestination_SQL_pwd
         destination_Restore_Filename = cls.cDestination_Restore_Filename

@@ -298,7 +298,6 @@ Public Class Einstellungen_copy
             Dim cserver = ""
             Dim cinstance = ""
             Dim cdatabase = ""
-            Dim cwindowsauthentication = ""
             Dim csql_user = ""
             Dim csql_pwd = ""
 
@@ -334,7 +333,6 @@ Public Class Einstellungen_copy
             cinstance = cls.cGet_Instance
             ' No database name is passed; the listing covers the server as a whole.
             cdatabase = ""
-            cwindowsauthentication = cls.cGet_WindowsAuthentication
             csql_user = cls.cGet_SQL_User
             csql_pwd = cls.cGet_SQL_pwd
 
@@ -476,7 +474,6 @@ Public Class Einstellungen_copy
             Dim cserver = ""
             Dim cinstance = ""
             Dim cdatabase = ""
-            Dim cwindowsauthentication = ""
             Dim csql_user = ""
             Dim csql_pwd = ""
 
@@ -509,7 +506,6 @@ Public Class Einstellungen_copy
             cserver = cls.cGet_Server
             cinstance = cls.cGet_Instance
             cdatabase = cls.cGet_Database
-            cwindowsauthentication = cls.cGet_WindowsAuthentication
             csql_user = cls.cGet_SQL_User
             csql_pwd = cls.cGet_SQL_pwd
 
@@ -596,7 +592,6 @@ Public Class Einstellungen_copy
             Dim cserver = ""
             Dim cinstance = ""
             Dim cdatabase = ""
-            Dim cwindowsauthentication = ""
             Dim csql_user = ""
             Dim csql_pwd = ""
 
@@ -628,7 +623,6 @@ Public Class Einstellungen_copy
             cserver = cls.cGet_Server
             cinstance = cls.cGet_Instance
             cdatabase = ""
-            cwindowsauthentication = cls.cGet_WindowsAuthentication
             csql_user = cls.cGet_SQL_User
             csql_pwd = cls.cGet_SQL_pwd
 
