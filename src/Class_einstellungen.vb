@@ -59,12 +59,12 @@ Public Class Class_einstellungen
                 Exit Sub
             End If
 
-            Dim xxcaption As String = ""
+            Dim tmp_error As String = ""
             ' dt_load skips these columns. The authentication flags are turned into radio buttons
             ' below instead of being bound directly.
             Dim xxausnahmen As String = "source_WindowsAuthentication;source_Port;destination_WindowsAuthentication;destination_Port"
             ' If loading fails the form is created but never shown.
-            If dt_load(f_einstellungen_copy, t, -1, xxausnahmen, False, "Eintrag bearbeiten", xxcaption) Then
+            If dt_load(f_einstellungen_copy, t, -1, xxausnahmen, False, "Eintrag bearbeiten", tmp_error) Then
                 ' Row 0 is the single record that the id query returns.
                 If nz(t, 0, "source_WindowsAuthentication", False) = True Then
                     f_einstellungen_copy.source_Anmeldung_windows_rb.Checked = True
@@ -142,10 +142,10 @@ Public Class Class_einstellungen
                 Exit Sub
             End If
 
-            Dim xxcaption As String = ""
+            Dim tmp_error As String = ""
             ' No columns are excluded, so every column is handed to dt_load.
             Dim xxausnahmen As String = ""
-            If dt_load(f_einstellungen_user, t, -1, xxausnahmen, False, "Eintrag bearbeiten", xxcaption) Then
+            If dt_load(f_einstellungen_user, t, -1, xxausnahmen, False, "Eintrag bearbeiten", tmp_error) Then
                 With f_einstellungen_user
                     .Text = "Eintrag bearbeiten"
                     .delete_btn.Visible = True
@@ -336,10 +336,10 @@ Public Class Class_einstellungen
             ToolTip1.SetToolTip(f_einstellungen.backup_new_btn, "Eintrag hinzufügen")
             ToolTip1.SetToolTip(f_einstellungen.copy_btn, "Eintrag kopieren")
 
-            Dim xxcaption As String = ""
+            Dim tmp_error As String = ""
             ' The version column is not loaded into the form.
             Dim xausnahmen As String = "version"
-            If dt_load(f_einstellungen, dt_einstellungen, -1, xausnahmen, False, "Einstellungen", xxcaption) = True Then
+            If dt_load(f_einstellungen, dt_einstellungen, -1, xausnahmen, False, "Einstellungen", tmp_error) = True Then
 
                 einstellungen_mail_view()
 

@@ -131,7 +131,7 @@ Public Class class_h_db
             db_close()
         Catch ex As Exception
             Class_h.error_description = Err.Description
-            Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "get_sring()", xsql, Err.Description)
+            Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "get_string()", xsql, Err.Description)
             db_close()
         End Try
         Return xret
@@ -220,7 +220,7 @@ Public Class class_h_db
             xret = cmd.ExecuteNonQuery()
 
         Catch ex As Exception
-            Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "dv_execute()", "SQL: " & xsql, Err.Description)
+            Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "db_execute()", "SQL: " & xsql, Err.Description)
             Class_h.error_description = Err.Description
             xret = -1
             db_close()

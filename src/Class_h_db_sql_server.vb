@@ -162,7 +162,7 @@ Public Class Class_h_db_sql_server
             xtable_result = xtable_temp
             xconnect.Close()
         Catch ex As Exception
-            Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "SQL_Server", "list_tables()", Err.Description)
+            Class_h_log.write_log(allgemein.vlog_eventlog, allgemein.vlog_file, allgemein.vlog_table, True, "SQL_Server", "table_size()", Err.Description)
             Class_h.error_description = Err.Description
             xtable_result = Nothing
             xconnect.Close()

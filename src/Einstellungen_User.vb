@@ -130,14 +130,14 @@ Public Class Einstellungen_User
                 Exit Sub
             End If
 
-            ' Felder die in der Tabelle Servers von den Controls aus dem Formular gefüllt werden sollen
-            Dim fields As String = "Typ;WindowsAuthentication;Port"
+            ' Felder, die nicht aus den Controls des Formulars gefüllt werden
+            Dim excludeFields As String = "Typ;WindowsAuthentication;Port"
 
             ' Formular Daten in DataTable übernehmen
-            Dim feldnamen_notexists As String = ""
-            ' On failure feldnamen_notexists carries the text that is shown to the user.
-            If Not Class_h_Form.dt_save(Me, dt, -1, fields, False, "Speichern", feldnamen_notexists) Then
-                c_einstellungen.status_show(Me, feldnamen_notexists, True)
+            Dim tmp_error As String = ""
+            ' On failure tmp_error carries the text that is shown to the user.
+            If Not Class_h_Form.dt_save(Me, dt, -1, excludeFields, False, "Speichern", tmp_error) Then
+                c_einstellungen.status_show(Me, tmp_error, True)
                 Exit Sub
             End If
 

@@ -128,10 +128,10 @@ Public Class Einstellungen_copy
             Dim excludeFields = "Source_WindowsAuthentication;Source_Port;Destination_WindowsAuthentication;Destination_Port;"
 
             'Daten aus den Feldern in die DB speichern
-            Dim message3 As String = ""
-            Dim ret_dt_save = class_h_Form.dt_save(Me, dt, -1, excludeFields, False, "Speichern", message3)
+            Dim tmp_error As String = ""
+            Dim ret_dt_save = class_h_Form.dt_save(Me, dt, -1, excludeFields, False, "Speichern", tmp_error)
             If ret_dt_save = False Then
-                c_einstellungen.status_show(Me, message3, True)
+                c_einstellungen.status_show(Me, tmp_error, True)
                 Exit Sub
             End If
 
@@ -271,15 +271,15 @@ Public Class Einstellungen_copy
     Private Sub Einstellungen_copy_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         'Paint event of the form
 
-        Dim pen9 As New System.Drawing.Pen(System.Drawing.Color.DarkGray, 1)
+        Dim myPen As New System.Drawing.Pen(System.Drawing.Color.DarkGray, 1)
         Dim g = e.Graphics
 
         ' Separator lines: y=555 lies between the group boxes, which end at 41+509=550, and the
         ' buttons at 568. y=35 lies between the aktiv box and the group boxes at 41. A width of
         ' 900 overruns the 833 px client area and is clipped.
-        g.DrawLine(pen9, 0, 555, 900, 555)
-        g.DrawLine(pen9, 0, 35, 900, 35)
-        pen9.Dispose()
+        g.DrawLine(myPen, 0, 555, 900, 555)
+        g.DrawLine(myPen, 0, 35, 900, 35)
+        myPen.Dispose()
     End Sub
 
     Private Sub Database_Determine_Click(sender As Object, e As EventArgs) Handles Database_Determine.Click
